@@ -1,0 +1,56 @@
+Partial Class DatabaseResourcesForm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents TabControl1 As TabControl
+    Friend WithEvents TabPage1 As TabPage
+    Friend WithEvents TabPage2 As TabPage
+    Friend WithEvents RemovalConfirmationCheckBox As CheckBox
+    Friend WithEvents ApplyButton As Button
+    Friend WithEvents ButtonCancel As Button
+    Friend WithEvents SplitContainer1 As SplitContainer
+    Friend WithEvents ResourcesGroupBox As GroupBox
+    Friend WithEvents Label1 As Label
+    Friend WithEvents ResourcesListView As ListView
+    Friend WithEvents ListViewTimer As Timer
+    Friend WithEvents ColumnHeader1 As ColumnHeader
+    Friend WithEvents ColumnHeader2 As ColumnHeader
+    Friend WithEvents ColumnHeader3 As ColumnHeader
+    Friend WithEvents ColumnHeader4 As ColumnHeader
+    Friend WithEvents ColumnHeader5 As ColumnHeader
+    Friend WithEvents ColumnHeader6 As ColumnHeader
+    Friend WithEvents FilterCategoryComboBox As ComboBox
+    Friend WithEvents FilterTagComboBox As ComboBox
+    Friend WithEvents FilterAuthorComboBox As ComboBox
+    Friend WithEvents FilterPartComboBox As ComboBox
+    Friend WithEvents SearchResourceTextBox As TextBox
+    Friend WithEvents Label2 As Label
+    Friend WithEvents NewResourceButton As Button
+    Friend WithEvents FilterNewCheckBox As CheckBox
+    Friend WithEvents RemoveResourceButton As Button
+    Friend WithEvents DuplicateResourceButton As Button
+    Friend WithEvents GroupBox1 As GroupBox
+    Friend WithEvents CategoriesListView As ListView
+    Friend WithEvents GroupBox6 As GroupBox
+    Friend WithEvents GroupBox5 As GroupBox
+    Friend WithEvents GroupBox4 As GroupBox
+    Friend WithEvents GroupBox3 As GroupBox
+    Friend WithEvents GroupBox2 As GroupBox
+    Friend WithEvents IconPictureBox As PictureBox
+    Friend WithEvents NotesTextBox As TextBox
+    Friend WithEvents AuthorsTextBox As TextBox
+    Friend WithEvents TagsTextBox As TextBox
+    Friend WithEvents ColumnHeader7 As ColumnHeader
+    Friend WithEvents WarningButton As Button
+    Friend WithEvents ResourceEditTextBox As TextBox
+    Friend WithEvents ResourceEditComboBox As ComboBox
+    Friend WithEvents ResourceMultilineEditTextBox As TextBox
+    Friend WithEvents GroupBox7 As GroupBox
+    Friend WithEvents FilesListView As ListView
+    Friend WithEvents ColumnHeader8 As ColumnHeader
+    Friend WithEvents ColumnHeader9 As ColumnHeader
+    Friend WithEvents ColumnHeader10 As ColumnHeader
+    Friend WithEvents ColumnHeader11 As ColumnHeader
+    Friend WithEvents ColumnHeader12 As ColumnHeader
+    Friend WithEvents ColumnHeader13 As ColumnHeader
+    Friend WithEvents GroupBox8 As GroupBox
+End Class
