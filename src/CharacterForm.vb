@@ -461,7 +461,7 @@ Public Class CharacterForm
             Dim elementResourceDirectoryName As String = SelectedElement.Resource.Name
             ' The folder is the database resource directory joined with the resource name. Its
             ' existence is checked before Explorer is launched.
-            Dim resourcePath As String = System.IO.Path.Join(databaseResourceDirectoryPath, elementResourceDirectoryName)
+            Dim resourcePath As String = System.IO.Path.Combine(databaseResourceDirectoryPath, elementResourceDirectoryName)
             If System.IO.Directory.Exists(resourcePath) Then
                 Process.Start("explorer.exe", resourcePath)
             Else

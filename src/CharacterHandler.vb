@@ -150,13 +150,14 @@ Module CharacterHandler
         Dim extension = Path.GetExtension(savePath)
         ' Only the exact lowercase ".rxgs3" extension marks a set. Any other extension saves as a
         ' plain character.
-        CurrentCharacter.SaveType = If(extension = ".rxgs3", RMXGEN_Character.CHARACTER_SAVE_TYPE.CHARACTER_RXGSet, RMXGEN_Character.CHARACTER_SAVE_TYPE.CHARACTER_RXGC)
+        CurrentCharacter.SaveType = If(extension = ".rxgs3", RMXGEN_Character.CHARACTER_SAVE_TYPE.SetSave, RMXGEN_Character.CHARACTER_SAVE_TYPE.CharacterSave)
         Dim charaJson As New RMXGEN_CharacterJSON(CurrentCharacter())
         Dim directoryPath = Path.GetDirectoryName(savePath)
         Dim filePath = Path.GetFileName(savePath)
         Try
             ' If saving throws, the recent-file list and the modified flag are left unchanged.
             RMXGEN_Json.SaveJSONFile(directoryPath, filePath, charaJson)
+            CurrentCharacter.SavePath = savePath
             MainFormManager.AddRecentFile(savePath)
             MainFormManager.CharacterModified = False
 
@@ -200,7 +201,7 @@ Module CharacterHandler
 
         Dim newCharacter = New RMXGEN_Character With {
             .SavePath = savePath,
-            .SaveType = If(extension = ".rxgs3", RMXGEN_Character.CHARACTER_SAVE_TYPE.CHARACTER_RXGSet, RMXGEN_Character.CHARACTER_SAVE_TYPE.CHARACTER_RXGC)
+            .SaveType = If(extension = ".rxgs3", RMXGEN_Character.CHARACTER_SAVE_TYPE.SetSave, RMXGEN_Character.CHARACTER_SAVE_TYPE.CharacterSave)
             }
         newCharacter.InitializePropagatedMasks()
 

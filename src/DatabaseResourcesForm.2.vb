@@ -97,14 +97,14 @@ Partial Public Class DatabaseResourcesForm
 
     Private Function GetEditedResourcePath(ByVal resourceKey As String) As String
         ' Always built from Program.database.ResourceDirectory, not from the cloned resources.
-        Return System.IO.Path.Join(Program.database.ResourceDirectory, resourceKey)
+        Return System.IO.Path.Combine(Program.database.ResourceDirectory, resourceKey)
     End Function
 
     Private Function GetEditedResourceIconPath(ByVal resourceKey As String) As String
         ' Returns "" for a resource with no tracked edit, so callers must check before using the
         ' path.
         If editedResources.ContainsKey(resourceKey) Then
-            Return System.IO.Path.Join(GetEditedResourcePath(resourceKey), editedResources(resourceKey).IconFileName)
+            Return System.IO.Path.Combine(GetEditedResourcePath(resourceKey), editedResources(resourceKey).IconFileName)
         Else
             Return ""
         End If
@@ -112,7 +112,7 @@ Partial Public Class DatabaseResourcesForm
 
     Private Function GetEditedResourceFilePath(ByVal resourceKey As String, ByVal fileKey As String) As String
         ' For example, fileKey "front" gives <ResourceDirectory>\<resourceKey>\front.png.
-        Return System.IO.Path.Join(GetEditedResourcePath(resourceKey), String.Format("{0}.png", fileKey))
+        Return System.IO.Path.Combine(GetEditedResourcePath(resourceKey), String.Format("{0}.png", fileKey))
     End Function
 
     Private Sub SetupUI()

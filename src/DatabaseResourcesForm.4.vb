@@ -41,7 +41,7 @@ Partial Public Class DatabaseResourcesForm
 		FilterTagComboBox.BeginUpdate()
 		FilterTagComboBox.Items.Clear()
 		FilterTagComboBox.Items.Add("*All tags")
-		For Each tag In ResourcesTagList()
+		For Each tag As String In ResourcesTagList()
 			FilterTagComboBox.Items.Add(tag)
 		Next
 		FilterTagComboBox.Items.Add("*Empty tags")

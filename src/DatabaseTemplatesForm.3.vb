@@ -123,7 +123,7 @@ Partial Public Class DatabaseTemplatesForm
         TemplateConfigurationListView.Items.Clear()
 
         'Add entries
-        For Each configuration In myTemplateConfigurations
+        For Each configuration As KeyValuePair(Of String, RMXGEN_TemplateConfiguration) In myTemplateConfigurations
             templateConfigurationKeyList.Add(configuration.Key)
             Dim newItem = TemplateConfigurationListView.Items.Add(configuration.Key)
             newItem.SubItems.Add(configuration.Value.Name)

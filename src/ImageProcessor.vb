@@ -131,7 +131,7 @@ Module ImageProcessor
         Dim lines As New List(Of String)
         ' Greedy wrapping: words join with spaces until the next one would exceed maxWidth.
         ' RemoveEmptyEntries means repeated or leading underscores produce no empty words.
-        Dim words As String() = text.Split("_"c, StringSplitOptions.RemoveEmptyEntries)
+        Dim words As String() = text.Split({"_"c}, StringSplitOptions.RemoveEmptyEntries)
         Dim currentLine As String = ""
 
         ' Iterate over each word in the text

@@ -48,7 +48,7 @@ Module Logger
             Log.Debug($"[ASYNC] <END> {message}")
         End If
     End Sub
-    Public Sub DebugStartHandler(message As String, programmaticCall As Boolean)
+    Public Sub DebugStartHandler(message As String, Optional programmaticCall As Boolean = False)
         If programmaticCall Then
             DebugStart($"[Code Trigger] {message} ")
         Else
@@ -57,7 +57,7 @@ Module Logger
             DebugStart($"[User Trigger] {message} ")
         End If
     End Sub
-    Public Sub DebugEndHandler(message As String, programmaticCall As Boolean)
+    Public Sub DebugEndHandler(message As String, Optional programmaticCall As Boolean = False)
         If programmaticCall Then
             DebugEnd($"[Code Trigger] {message} ")
         Else

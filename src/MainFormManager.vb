@@ -1024,6 +1024,8 @@ Public Module MainFormManager
         If RecentFiles.Count > maxRecentFiles Then
             RecentFiles = RecentFiles.Take(maxRecentFiles).ToList()
         End If
+        ' Saved at once, since Reinitialize reloads the list from My.Settings.
+        SaveRecentFiles()
         UpdateRecentFilesMenu()
         Logger.DebugEnd("MainFormManager.AddRecentFile()", False)
 

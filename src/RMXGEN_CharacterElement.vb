@@ -199,7 +199,7 @@ Public Class RMXGEN_CharacterElement : Implements ICloneable
         For Each templatePictures In Me.TemplateLayerPictures
             'All templates
             newElementClone.TemplateLayerPictures.Add(templatePictures.Key, New Dictionary(Of String, Bitmap))
-            For Each layerPicture In templatePictures.Value
+            For Each layerPicture As KeyValuePair(Of String, Bitmap) In templatePictures.Value
                 newElementClone.TemplateLayerPictures(templatePictures.Key).Add(layerPicture.Key, layerPicture.Value)
             Next
         Next
@@ -246,7 +246,7 @@ Public Class RMXGEN_CharacterElement : Implements ICloneable
 
         'Release bitmaps
         For Each templatePixtures In TemplateLayerPictures
-            For Each layerPicture In templatePixtures.Value
+            For Each layerPicture As KeyValuePair(Of String, Bitmap) In templatePixtures.Value
                 ' Dictionaries returned earlier by AllLayerPictures hold these same bitmaps and
                 ' are unusable after this point.
                 layerPicture.Value.Dispose()

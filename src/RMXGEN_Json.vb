@@ -133,16 +133,15 @@ Module RMXGEN_Json
     End Sub
     Public Sub SaveJSONFile(folderPath As String, fileName As String, obj As Object)
         Logger.DebugStart($"RMXGEN_Json.SaveJSONFile(folderPath={folderPath},fileName={fileName})")
-        ' With Path.Join, a rooted fileName does not replace folderPath as it would with
-        ' Path.Combine in the load overloads.
-        Dim filePath = Path.Join(folderPath, fileName)
+        ' Path.Combine, as in the load overloads.
+        Dim filePath = Path.Combine(folderPath, fileName)
         Dim json As String = JsonConvert.SerializeObject(obj, Formatting.Indented)
         File.WriteAllText(filePath, json)
         Logger.DebugEnd($"RMXGEN_Json.SaveJSONFile(folderPath={folderPath},fileName={fileName})")
     End Sub
     Public Sub SaveIntegerFile(folderPath As String, fileName As String, int As Integer)
         Logger.DebugStart($"RMXGEN_Json.SaveIntegerFile(folderPath={folderPath},fileName={fileName})")
-        Dim filePath = Path.Join(folderPath, fileName)
+        Dim filePath = Path.Combine(folderPath, fileName)
         ' The value is written as digits only, with no trailing newline, so LoadIntegerFile reads
         ' the same number back.
         File.WriteAllText(filePath, int.ToString)

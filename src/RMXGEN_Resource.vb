@@ -103,7 +103,7 @@ Public Class RMXGEN_Resource
             Return Nothing
         End If
 
-        Return Path.Join(Program.database.ResourceDirectory, iconPath)
+        Return Path.Combine(Program.database.ResourceDirectory, iconPath)
     End Function
 
 End Class

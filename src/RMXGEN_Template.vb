@@ -50,7 +50,7 @@ Public Class RMXGEN_Template
             .Tiles = New RMXGEN_XY(Me.Tiles.X, Me.Tiles.Y)
         }
 
-        For Each layers In Me.Layers
+        For Each layers As KeyValuePair(Of String, RMXGEN_Layer) In Me.Layers
             newTemplate.Layers.Add(
                 layers.Key,
                 layers.Value.Clone()

@@ -116,7 +116,7 @@ Module RXGE1Handler
 
                 ' Coloring depends only on whether the mask key count is zero. Tiles are always
                 ' 1×1.
-                Dim template As New RMXGEN_Template(tKPath, templateKey, boxX, boxY) With {.Coloring = If(maskKeys = 0, RMXGEN_Template.COLOR_MODE.NoMask, RMXGEN_Template.COLOR_MODE.Mask), .Tiles = New RMXGEN_XY(1, 1)}
+                Dim template As New RMXGEN_Template(tKPath, templateKey, boxX, boxY) With {.Coloring = If(maskKeys = 0, RMXGEN_Template.COLOR_MODE.Files, RMXGEN_Template.COLOR_MODE.Mask), .Tiles = New RMXGEN_XY(1, 1)}
                 'Lectura inversa
                 For l As Integer = layerKey.Count - 1 To 0 Step -1
                     ' Layers are added last-read first, so the template's layer order is the

@@ -41,7 +41,7 @@ Module RXGE2Handler
                 Dim t_color As Byte = strmRXGE.ReadByte()
 
                 Dim t_template As New RMXGEN_Template(t_key, t_name, t_x, t_y)
-                t_template.Coloring = If(t_color = 1, RMXGEN_Template.COLOR_MODE.GRAYSCALE, RMXGEN_Template.COLOR_MODE.RAW)
+                t_template.Coloring = If(t_color = 1, RMXGEN_Template.COLOR_MODE.Files, RMXGEN_Template.COLOR_MODE.Mask)
                 t_template.Tiles = New RMXGEN_XY(1, 1)
 
                 ' Layers are always read, even for a duplicate template, so the stream stays

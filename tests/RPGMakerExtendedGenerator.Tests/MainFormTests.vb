@@ -1,0 +1,21 @@
+Public Class MainFormTests
+
+    <Fact>
+    Public Sub StartShowsFivePanelsAndNewCharacter()
+        NewWorkingFolder()
+        WriteEmptyDatabase()
+        Dim form = StartMainForm()
+        Try
+            Assert.IsType(Of CategoryPartFilterForm)(form.FilterPanel.Controls(0))
+            Assert.IsType(Of PreviewForm)(form.PreviewPanel.Controls(0))
+            Assert.IsType(Of ElementsForm)(form.ElementsPanel.Controls(0))
+            Assert.IsType(Of CharacterForm)(form.CharacterPanel.Controls(0))
+            Assert.IsType(Of ColorForm)(form.ColorPanel.Controls(0))
+            Assert.Equal("RPG Maker Extended Generator - New character", form.Text.TrimEnd(ChrW(0), " "c))
+            Assert.NotNull(CharacterHandler.CurrentCharacter())
+        Finally
+            CloseMainForm(form)
+        End Try
+    End Sub
+
+End Class
