@@ -140,10 +140,10 @@ Class ResourceHandler
     End Sub
 
     ''' <summary>
-    ''' Only the first file with a given resource name creates the resource, so its template and
-    ''' layer decide Part. Later files only join Files, and a second file with the same name without
-    ''' extension is not added. Blank author and tag entries are dropped, so an empty rule string
-    ''' yields an empty list.
+    ''' Only the first file with a given resource name creates the resource. Part comes from the
+    ''' first file whose template and layer give one (an icon file has no template), and later files
+    ''' only join Files. A second file with the same name without extension is not added. Blank
+    ''' author and tag entries are dropped, so an empty rule string yields an empty list.
     ''' </summary>
     Private Sub AddNewMakerResource(resourceName As String, fileName As String, category As String, file As RMXGEN_ResourceFile)
 
@@ -172,13 +172,15 @@ Class ResourceHandler
         Next
 
         'Create the resource and add the file to it
+        Dim filePart As String = database.PartAssociatedWithLayerTemplate(file.Template, file.Layer)
         database.Resources.TryAdd(resourceName, New RMXGEN_Resource(resourceName) With {
                                            .Categories = New List(Of String) From {category},
                                            .Authors = strippedAuthors,
                                            .Notes = rules.Notes,
                                            .Tags = tags,
-                                           .Part = database.PartAssociatedWithLayerTemplate(file.Template, file.Layer)
+                                           .Part = filePart
                                            })
+        If filePart <> "" AndAlso database.Resources(resourceName).Part = "" Then database.Resources(resourceName).Part = filePart
         'Add the file to the resource createed
         database.Resources(resourceName).Files.TryAdd(fileName, file)
     End Sub
