@@ -18,7 +18,7 @@ Module CharacterHandler
 
     Sub CreateNewCharacter()
 
-        For Each key In characters.Keys
+        For Each key In characters.Keys.ToList()
             characters(key) = Nothing
         Next
         characters.Clear()
