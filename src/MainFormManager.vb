@@ -227,6 +227,8 @@ Public Module MainFormManager
         ' replaced.
         undoStackCharacter = New Stack(Of RMXGEN_Character)
         redoStackCharacter = New Stack(Of RMXGEN_Character)
+        MainForm.SetUndoEnabled(False)
+        MainForm.SetRedoEnabled(False)
 
         SelectedCharacterElementIndex = -1
         ' The selection is cleared before the character is disposed, so the panel does not keep an
@@ -304,6 +306,8 @@ Public Module MainFormManager
 
         undoStackCharacter = New Stack(Of RMXGEN_Character)
         redoStackCharacter = New Stack(Of RMXGEN_Character)
+        MainForm.SetUndoEnabled(False)
+        MainForm.SetRedoEnabled(False)
 
         Logger.DebugEnd("MainFormManager.PreOpenAddCharacter()", False)
 
@@ -469,20 +473,25 @@ Public Module MainFormManager
         SelectedCharacterElementIndex = -1
         CharacterForm.SelectedElement = Nothing
 
-        'Disposing current character
-        If CharacterHandler.CurrentCharacter IsNot Nothing Then
-            CharacterHandler.CurrentCharacter().Dispose()
-            characterPreview.Dispose()
-        End If
+        Dim oldCharacter = CharacterHandler.CurrentCharacter()
+        Dim oldPreview = characterPreview
 
         'OpenRXGC3 of character and/or set
         Dim warnings As List(Of String) = CharacterHandler.OpenCharacterRXGC3(filePath)
-        ' A character opened from its own format starts unmodified and is added to the recent
-        ' files. The imports from other formats are not added.
-        CharacterModified = False
+        ' A file that can't be read leaves the current character as it was.
+        If CharacterHandler.CurrentCharacter() IsNot oldCharacter Then
+            'Disposing former character
+            If oldCharacter IsNot Nothing Then
+                oldCharacter.Dispose()
+                oldPreview.Dispose()
+            End If
+            ' A character opened from its own format starts unmodified and is added to the recent
+            ' files. The imports from other formats are not added.
+            CharacterModified = False
 
-        'Add the load to the recent loads
-        AddRecentFile(filePath)
+            'Add the load to the recent loads
+            AddRecentFile(filePath)
+        End If
 
         'Unlocking form
         PostOpenAddCharacter(warnings)

@@ -83,4 +83,57 @@ Public Class MenuTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub UndoAndRedoAfterAChangeThenNewDisablesBoth()
+        Dim form = StartOnSample()
+        Try
+            Assert.False(form.UndoToolStripMenuItem.Enabled)
+            AddSampleElement()
+            Assert.True(form.UndoToolStripMenuItem.Enabled)
+            Assert.False(form.RedoToolStripMenuItem.Enabled)
+
+            form.UndoToolStripMenuItem.PerformClick()
+            Assert.Empty(CharacterHandler.CurrentCharacter().Elements)
+            Assert.False(form.UndoToolStripMenuItem.Enabled)
+            Assert.True(form.RedoToolStripMenuItem.Enabled)
+
+            form.RedoToolStripMenuItem.PerformClick()
+            Assert.Equal(SampleDatabase.ResourceName, CharacterHandler.CurrentCharacter().Elements.Single().Resource.Name)
+            Assert.True(form.UndoToolStripMenuItem.Enabled)
+            Assert.False(form.RedoToolStripMenuItem.Enabled)
+            Assert.EndsWith("*", Title(form))
+
+            form.UndoToolStripMenuItem.PerformClick()
+            form.NewToolStripMenuItem.PerformClick()
+            Assert.False(form.UndoToolStripMenuItem.Enabled)
+            Assert.False(form.RedoToolStripMenuItem.Enabled)
+        Finally
+            CloseMainForm(form)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub OpeningAMissingOrUnreadableFileKeepsTheCurrentCharacter()
+        Dim form = StartOnSample()
+        Dim seen As New List(Of String)
+        Dim timer = AnswerMessageBoxes("OK", seen)
+        Try
+            AddSampleElement()
+            Dim before = CharacterHandler.CurrentCharacter()
+            File.WriteAllText("broken.rxgc3", "this is not json")
+            For Each badPath In {Path.GetFullPath("missing.rxgc3"), Path.GetFullPath("broken.rxgc3")}
+                MainFormManager.OpenCharacterRXGC3(badPath)
+                Assert.True(form.Enabled)
+                Assert.Same(before, CharacterHandler.CurrentCharacter())
+                Assert.Equal(SampleDatabase.ResourceName, before.Elements.Single().Resource.Name)
+                Assert.True(MainFormManager.CharacterModified)
+                Assert.Empty(MainFormManager.RecentFiles)
+            Next
+            Assert.Equal(2, seen.Count)
+        Finally
+            timer.Dispose()
+            CloseMainForm(form)
+        End Try
+    End Sub
+
 End Class
