@@ -58,14 +58,19 @@ Public Class MenuTests
     End Function
 
     <Fact>
-    Public Sub SaveAsCharacterThenOpenBringsElementsColoursAndOffsetsBack()
+    Public Sub SaveAsCharacterThenSaveThenOpenBringsElementsColoursAndOffsetsBack()
         Dim form = StartOnSample()
         Try
             AddSampleElement()
-            CharacterHandler.CurrentCharacter().SetColor(0, SampleDatabase.MaskKey, SampleDatabase.RedGradient)
-            CallPrivate(MainFormManager.CharacterForm, "ChangeOffset", 3, -2)
             Dim savePath = Path.GetFullPath("hero.rxgc3")
             Assert.True(SaveAs(form, savePath))
+            Assert.Equal("RPG Maker Extended Generator - hero.rxgc3", Title(form))
+
+            CharacterHandler.CurrentCharacter().SetColor(0, SampleDatabase.MaskKey, SampleDatabase.RedGradient)
+            CallPrivate(MainFormManager.CharacterForm, "ChangeOffset", 3, -2)
+            Assert.EndsWith("*", Title(form))
+            ' Save writes to the character's file without asking.
+            form.SaveToolStripMenuItem.PerformClick()
             Assert.Equal("RPG Maker Extended Generator - hero.rxgc3", Title(form))
 
             form.NewToolStripMenuItem.PerformClick()
@@ -78,6 +83,65 @@ Public Class MenuTests
             Assert.Equal("(3,-2)", element.Offsets(SampleDatabase.TemplateKey).ToString())
             Assert.Equal("RPG Maker Extended Generator - hero.rxgc3", Title(form))
             Assert.True(form.Enabled)
+        Finally
+            CloseMainForm(form)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SaveAsSetThenAddItToAnotherCharacter()
+        Dim form = StartOnSample()
+        Try
+            AddSampleElement()
+            CharacterHandler.CurrentCharacter().SetColor(0, SampleDatabase.MaskKey, SampleDatabase.BlueGradient)
+            Dim setPath = Path.GetFullPath("hair.rxgs3")
+            Assert.True(SaveAs(form, setPath))
+            Assert.Equal(RMXGEN_Character.CHARACTER_SAVE_TYPE.SetSave, CharacterHandler.CurrentCharacter().SaveType)
+
+            form.NewToolStripMenuItem.PerformClick()
+            AddSampleElement()
+            MainFormManager.AddCharacterRXGC3(setPath)
+
+            Dim elements = CharacterHandler.CurrentCharacter().Elements
+            Assert.Equal(2, elements.Count)
+            Assert.Null(elements(0).MaskColors(SampleDatabase.MaskKey))
+            Assert.Equal(SampleDatabase.BlueGradient, elements(1).MaskColors(SampleDatabase.MaskKey))
+            Assert.Equal("RPG Maker Extended Generator - New character *", Title(form))
+            Assert.Equal(setPath, MainFormManager.RecentFiles.First())
+        Finally
+            CloseMainForm(form)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub RecentFilesKeepTheTenNewestAcrossARestartAndOpenTheirFile()
+        Dim form = StartOnSample()
+        Try
+            AddSampleElement()
+            Dim paths = Enumerable.Range(1, 11).Select(Function(n) Path.GetFullPath($"hero{n}.rxgc3")).ToList()
+            SaveAs(form, paths(0))
+            For Each filePath In paths.Skip(1)
+                File.Copy(paths(0), filePath)
+            Next
+            For Each filePath In paths
+                MainFormManager.OpenCharacterRXGC3(filePath)
+            Next
+            Dim newestFirst = Enumerable.Reverse(paths).Take(10).ToList()
+            Assert.Equal(newestFirst, MainFormManager.RecentFiles)
+
+            ' A restart reads the list back from the saved settings.
+            MainFormManager.RecentFiles = New List(Of String)
+            RPG_Maker_Extended_Generator.My.MySettings.Default.Reload()
+            MainFormManager.Reinitialize()
+            Assert.Equal(newestFirst, MainFormManager.RecentFiles)
+            Dim items = form.RecentFilesToolStripMenuItem.DropDownItems.Cast(Of ToolStripItem)()
+            Assert.Equal(newestFirst, items.Select(Function(item) item.Text))
+
+            form.NewToolStripMenuItem.PerformClick()
+            items.Last().PerformClick()
+            Assert.Equal(paths(1), CharacterHandler.CurrentCharacter().SavePath)
+            Assert.Single(CharacterHandler.CurrentCharacter().Elements)
+            Assert.Equal(paths(1), MainFormManager.RecentFiles.First())
         Finally
             CloseMainForm(form)
         End Try
@@ -130,6 +194,52 @@ Public Class MenuTests
                 Assert.Empty(MainFormManager.RecentFiles)
             Next
             Assert.Equal(2, seen.Count)
+        Finally
+            timer.Dispose()
+            CloseMainForm(form)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ClosingWithAModifiedCharacterAsksAndCancelKeepsTheWindow()
+        Dim form = StartOnSample()
+        Dim seen As New List(Of String)
+        Dim timer = AnswerMessageBoxes("Cancel", seen)
+        Try
+            AddSampleElement()
+            SaveAs(form, Path.GetFullPath("hero.rxgc3"))
+            CallPrivate(MainFormManager.CharacterForm, "ChangeOffset", 1, 0)
+            form.Close()
+            Assert.Equal({"Unsaved character"}, seen)
+            Assert.False(form.IsDisposed)
+
+            timer.Dispose()
+            timer = AnswerMessageBoxes("Yes", seen)
+            form.Close()
+            Assert.Equal(2, seen.Count)
+            Assert.True(form.IsDisposed)
+            Assert.Contains("""X"": 1", File.ReadAllText("hero.rxgc3"))
+        Finally
+            timer.Dispose()
+            CloseMainForm(form)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub RandomCharacterWarnsWithoutCategoryAndUsesTheSelectedOne()
+        Dim form = StartOnSample()
+        Dim seen As New List(Of String)
+        Dim timer = AnswerMessageBoxes("OK", seen)
+        Try
+            MainFormManager.CategoryPartFilterForm.CategoriesListBox.SelectedIndex = -1
+            form.RandomCharacterToolStripMenuItem.PerformClick()
+            Assert.Equal({"No category selected"}, seen)
+            Assert.Empty(CharacterHandler.CurrentCharacter().Elements)
+
+            MainFormManager.CategoryPartFilterForm.CategoriesListBox.SelectedIndex = 0
+            form.RandomCharacterToolStripMenuItem.PerformClick()
+            Assert.Equal(SampleDatabase.ResourceName, CharacterHandler.CurrentCharacter().Elements.Single().Resource.Name)
+            Assert.True(form.Enabled)
         Finally
             timer.Dispose()
             CloseMainForm(form)
