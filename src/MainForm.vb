@@ -201,6 +201,8 @@ Public Class MainForm
     End Sub
 
     Private Sub ExportPicturesToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ExportPicturesToolStripMenuItem.Click
+        ' As in PreviewForm, the export needs a selected template configuration.
+        If MainFormManager.SelectedTemplateConfigurationIndex < 0 Then Return
         Dim exportPicturesForm As New ExportPicturesForm(MainFormManager.SelectedConfigurationKey())
         exportPicturesForm.ShowDialog(Me)
     End Sub

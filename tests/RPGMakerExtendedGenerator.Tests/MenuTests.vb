@@ -246,4 +246,47 @@ Public Class MenuTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub EditorAndHelpItemsOpenTheirWindows()
+        Dim form = StartOnSample()
+        Dim opened As New List(Of String)
+        Dim timer As New Timer With {.Interval = 50}
+        AddHandler timer.Tick,
+            Sub()
+                For Each dialog In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList()
+                    opened.Add(dialog.GetType().Name)
+                    dialog.Close()
+                Next
+            End Sub
+        timer.Start()
+        Try
+            For Each item In {form.RandomizationRulesToolStripMenuItem, form.CategoriesToolStripMenuItem, form.ResourcesToolStripMenuItem,
+                              form.TemplatesToolStripMenuItem, form.GradientsToolStripMenuItem, form.MaskColorsToolStripMenuItem,
+                              form.ImportMakerToolStripMenuItem, form.ExportPicturesToolStripMenuItem, form.ChangelogToolStripMenuItem,
+                              form.AboutToolStripMenuItem}
+                item.PerformClick()
+            Next
+            Assert.Equal({"RandomizationRulesForm", "DatabaseCategoriesForm", "DatabaseResourcesForm", "DatabaseTemplatesForm",
+                          "DatabaseGradientsForm", "DatabaseMaskColorsForm", "ImportMakerForm", "ExportPicturesForm",
+                          "ChangelogForm", "AboutForm"}, opened)
+        Finally
+            timer.Dispose()
+            CloseMainForm(form)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ExportPicturesDoesNothingWithoutATemplateConfiguration()
+        NewWorkingFolder()
+        WriteEmptyDatabase()
+        Dim form = StartMainForm()
+        Try
+            form.ExportPicturesToolStripMenuItem.PerformClick()
+            Assert.DoesNotContain(Application.OpenForms.Cast(Of Form)(), Function(f) f.Modal)
+            Assert.True(form.Enabled)
+        Finally
+            CloseMainForm(form)
+        End Try
+    End Sub
+
 End Class
