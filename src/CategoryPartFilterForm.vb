@@ -58,6 +58,20 @@ Public Class CategoryPartFilterForm
         DebugTriggerFlagByCode_TagsCheckedListBox = False
     End Sub
 
+    Private Sub TagSelectButtons_Click(sender As Object, e As EventArgs) Handles TagSelectAllButton.Click, TagSelectNoneButton.Click
+        Logger.DebugStartHandler("CategoryPartFilterForm.TagSelectButtons_Click()")
+
+        ' The flag stops each ItemCheck from running PostCheck, which runs once at the end.
+        For index As Integer = 0 To TagsCheckedListBox.Items.Count - 1
+            DebugTriggerFlagByCode_TagsCheckedListBox = True
+            TagsCheckedListBox.SetItemChecked(index, sender Is TagSelectAllButton)
+        Next
+        DebugTriggerFlagByCode_TagsCheckedListBox = False
+        TagsCheckedListBox_PostCheck()
+
+        Logger.DebugEndHandler("CategoryPartFilterForm.TagSelectButtons_Click()")
+    End Sub
+
     Sub TagsCheckedListBox_PostCheck()
         Logger.DebugStart("CategoryPartFilterForm.TagsCheckedListBox_PostCheck()", False)
 

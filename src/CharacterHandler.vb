@@ -18,7 +18,7 @@ Module CharacterHandler
 
     Sub CreateNewCharacter()
 
-        For Each key In characters.Keys
+        For Each key In characters.Keys.ToList()
             characters(key) = Nothing
         Next
         characters.Clear()
@@ -96,7 +96,7 @@ Module CharacterHandler
                         newCharacter.AddElementFromResource(database.OrganizedResources(randomRes))
                         ' AddElementFromResource appends, so Last is the element just added. Each
                         ' of its masks gets a random gradient from that mask's categories.
-                        For Each kvp2 In newCharacter.Elements.Last.MaskColors
+                        For Each kvp2 In newCharacter.Elements.Last.MaskColors.ToList()
                             Dim randomGrad = database.GetRandomGradientAmongstCategories(database.MaskColors(kvp2.Key).Categories)
                             newCharacter.Elements.Last.MaskColors(kvp2.Key) = randomGrad
                         Next
@@ -107,7 +107,7 @@ Module CharacterHandler
 
         ' Propagated colours are randomized first, so the set file's colours below can override
         ' them.
-        For Each kvp In newCharacter.PropagatedMaskColors
+        For Each kvp In newCharacter.PropagatedMaskColors.ToList()
             Dim randomgrad = database.GetRandomGradientAmongstCategories(Database.MaskColors(kvp.Key).Categories)
             newCharacter.PropagatedMaskColors(kvp.Key) = randomgrad
         Next

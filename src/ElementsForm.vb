@@ -40,9 +40,10 @@ Public Class ElementsForm
 
                 '-- TASK : Load and resize icon---------------------------
                 Dim resourceIconPath As String = kv.Value.IconFilePath()
-                ' Runs off the UI thread, so only the captured path, key and item are used here,
-                ' never a control.
-                Dim iconLoadingTask As Task = Task.Run(Function()
+                ' Runs on the UI thread's scheduler: under Mono, libgdiplus crashes when several
+                ' threads draw text at once (LoadEmptyIcon). Only the captured path, key and item
+                ' are used here, never a control.
+                Dim iconLoadingTask As Task = Task.Factory.StartNew(Function()
                                                            Dim localImage As Image
                                                            ' An empty path or a failed load both fall back to a
                                                            ' placeholder icon built from the resource key.
@@ -53,7 +54,7 @@ Public Class ElementsForm
                                                                If localImage Is Nothing Then localImage = ImageProcessor.LoadEmptyIcon(kv.Key, True)
                                                            End If
                                                            Return (localImage, CurrentItem) 'TASK : Returns data to load
-                                                       End Function).ContinueWith(Sub(t As Task(Of (Image, ListViewItem))) 'CONTINUE WITH : On completion, load the icon.
+                                                       End Function, Threading.CancellationToken.None, TaskCreationOptions.None, TaskScheduler.FromCurrentSynchronizationContext()).ContinueWith(Sub(t As Task(Of (Image, ListViewItem))) 'CONTINUE WITH : On completion, load the icon.
                                                                                       ' A faulted or cancelled load adds no image, and its
                                                                                       ' item keeps the provisional index.
                                                                                       If t.Status = TaskStatus.RanToCompletion Then

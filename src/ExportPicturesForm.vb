@@ -62,7 +62,7 @@ Public Class ExportPicturesForm
     ''' </summary>
     Public Function TemplatePicture(templateKey As String) As Bitmap
         If Not templatePictures.ContainsKey(templateKey) Then
-            templatePictures(templateKey) = characterPreview.TemplatesPictures(templateKey)
+            templatePictures(templateKey) = characterPreview.TemplatePicture(templateKey)
         End If
         Return templatePictures(templateKey)
     End Function

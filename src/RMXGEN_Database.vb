@@ -64,7 +64,7 @@ Public Class RMXGEN_Database
 
     Public Sub CleanCategories()
         For Each category As RMXGEN_Category In Categories.Values
-            For Each partName In category.Parts
+            For Each partName In category.Parts.ToList()
                 If Not Parts.Order.Contains(partName) Then
                     category.RemovePart(partName)
                 End If
@@ -144,7 +144,7 @@ Public Class RMXGEN_Database
                 Randomizer.SetPartProbability(partName, 0)
             End If
         Next
-        For Each partName In Randomizer.GetPartsKeys
+        For Each partName In Randomizer.GetPartsKeys.ToList()
             If Not Parts.Order.Contains(partName) Then
                 Randomizer.DeletePart(partName)
             End If

@@ -860,7 +860,7 @@ Public Class RandomizationRulesForm
     Private Sub ResetRulesButton_Click(sender As Object, e As EventArgs) Handles ResetRulesButton.Click
         Logger.DebugStartHandler("RandomizationRulesForm.ResetRulesButton_Click()")
         If MessageBox.Show("Are you sure you want to reset all rules to default values?", "Reset rules?", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
-            For Each kvp As KeyValuePair(Of String, Integer) In myRandomizer.PartProbabilities
+            For Each kvp As KeyValuePair(Of String, Integer) In myRandomizer.PartProbabilities.ToList()
 
                 Dim defaultValue As Integer = DefaultRandomizerValue(kvp.Key)
                 If kvp.Value <> defaultValue Then
@@ -868,7 +868,7 @@ Public Class RandomizationRulesForm
                     myRandomizer.PartProbabilities(kvp.Key) = defaultValue
                 End If
             Next
-            For Each kvp As KeyValuePair(Of String, String) In myRandomizer.PartCategories
+            For Each kvp As KeyValuePair(Of String, String) In myRandomizer.PartCategories.ToList()
                 myRandomizer.PartCategories(kvp.Key) = ""
             Next
             RefreshPartList()

@@ -1,0 +1,303 @@
+''' <summary>
+''' Building a character in the main window, through the five panels as MainForm joins them, on
+''' the database that SampleDatabase writes.
+''' </summary>
+Public Class CharacterBuildingTests
+
+    ''' <summary>
+    ''' A point inside the mask of body_a in the first tile of "chara", and the left edge of its
+    ''' picture (outside the mask).
+    ''' </summary>
+    Private ReadOnly MaskPoint As New Point(BodyBox.X + 4, BodyBox.Y + 5)
+    Private ReadOnly EdgePoint As New Point(BodyBox.X, BodyBox.Y + 5)
+
+    Private Shared Function StartOnSample() As MainForm
+        NewWorkingFolder()
+        WriteSampleDatabase()
+        Return StartMainForm()
+    End Function
+
+    ''' <summary>
+    ''' Lets the icon tasks and the panels' timers finish.
+    ''' </summary>
+    Private Shared Sub Pump(Optional milliseconds As Integer = 300)
+        Dim until = Date.Now.AddMilliseconds(milliseconds)
+        While Date.Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        End While
+    End Sub
+
+    Private Shared Function PreviewPixel(p As Point) As Color
+        Dim image = DirectCast(MainFormManager.PreviewForm.PreviewPictureBox.Image, Bitmap)
+        Return image.GetPixel(p.X, p.Y)
+    End Function
+
+    Private Shared Sub AddSelectedResource()
+        MainFormManager.ElementsForm.AddButton.PerformClick()
+        Pump(100)
+    End Sub
+
+    Private Shared Sub ChooseGradient(gradientKey As String)
+        Dim category = database.Gradients(gradientKey).Category
+        Dim page = MainFormManager.ColorForm.GradientTabs.TabPages($"tabGradient_{category}")
+        DirectCast(page.Controls(0), ListView).Items(gradientKey).Selected = True
+    End Sub
+
+    ''' <summary>
+    ''' Answers the next modal dialog that matches: a Windows Forms timer waits for it to be shown
+    ''' and then runs the answer on it. A dialog that never matches is closed after five seconds,
+    ''' so no test can block on it.
+    ''' </summary>
+    Private Shared Sub Answer(isIt As Func(Of Form, Boolean), act As Action(Of Form))
+        Dim ticks = 0
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               ticks += 1
+                               Dim f = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Visible AndAlso x.Modal AndAlso isIt(x))
+                               If f Is Nothing AndAlso ticks > 100 Then f = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Visible AndAlso x.Modal)
+                               If f Is Nothing Then Return
+                               t.Stop()
+                               t.Dispose()
+                               If ticks > 100 Then f.Close() Else act(f)
+                           End Sub
+        t.Start()
+    End Sub
+
+    Private Shared Sub AnswerMessageBox(button As String)
+        Answer(Function(f) f.GetType().Name = "MessageBoxForm",
+               Sub(f) f.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = button).PerformClick())
+    End Sub
+
+    ''' <summary>
+    ''' Types the path into Mono's open or save file dialog and confirms it.
+    ''' </summary>
+    Private Shared Sub AnswerFileDialog(filePath As String)
+        Answer(Function(f) f.GetType().Name = "DialogForm",
+               Sub(f)
+                   f.Controls.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = filePath
+                   f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Save" OrElse b.Text = "Open").PerformClick()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AddedElementIsDrawnInThePreview()
+        Dim form = StartOnSample()
+        Try
+            Pump()
+            Assert.Equal("body_a", MainFormManager.SelectedResource().Name)
+            Assert.NotEqual(Grey.ToArgb(), PreviewPixel(MaskPoint).ToArgb())
+
+            AddSelectedResource()
+
+            Assert.Equal("body_a", CharacterHandler.CurrentCharacter().Elements.Single().Resource.Name)
+            Assert.Same(CharacterHandler.CurrentCharacter().Elements(0), MainFormManager.CharacterForm.SelectedElement)
+            Assert.Equal(Grey.ToArgb(), PreviewPixel(MaskPoint).ToArgb())
+            Assert.EndsWith("*", form.Text)
+        Finally
+            CloseMainForm(form)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub GradientChoiceRecoloursTheMaskPixelsOnly()
+        Dim form = StartOnSample()
+        Try
+            Pump()
+            AddSelectedResource()
+            Assert.Equal("skin", MainFormManager.ColorForm.MaskColorListView.SelectedItems(0).Name)
+
+            ChooseGradient("Peach")
+
+            Dim index = 255 - Grey.R
+            Assert.Equal("Peach", CharacterHandler.CurrentCharacter().Elements(0).MaskColors("skin"))
+            Assert.Equal(database.Gradients("Peach").ColorTrueArray()(index).ToColor().ToArgb(), PreviewPixel(MaskPoint).ToArgb())
+            Assert.Equal(Grey.ToArgb(), PreviewPixel(EdgePoint).ToArgb())
+
+            ChooseGradient("Olive")
+
+            Assert.Equal(database.Gradients("Olive").ColorTrueArray()(index).ToColor().ToArgb(), PreviewPixel(MaskPoint).ToArgb())
+        Finally
+            CloseMainForm(form)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DeletedElementLeavesThePreview()
+        Dim form = StartOnSample()
+        Try
+            Pump()
+            AddSelectedResource()
+
+            MainFormManager.CharacterForm.RemoveElementButton.PerformClick()
+
+            Assert.Empty(CharacterHandler.CurrentCharacter().Elements)
+            Assert.NotEqual(Grey.ToArgb(), PreviewPixel(MaskPoint).ToArgb())
+            Assert.False(MainFormManager.CharacterForm.RemoveElementButton.Enabled)
+        Finally
+            CloseMainForm(form)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub OffsetButtonMovesTheDrawing()
+        Dim form = StartOnSample()
+        Try
+            Pump()
+            AddSelectedResource()
+            Dim characterForm = MainFormManager.CharacterForm
+            Dim args As New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)
+            Dim press = GetType(CharacterForm).GetMethod("OffsetRotationButton_MouseDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+            Dim release = GetType(CharacterForm).GetMethod("OffsetRotationButton_MouseUp", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+
+            press.Invoke(characterForm, {characterForm.OffsetRightButton, args})
+            release.Invoke(characterForm, {characterForm.OffsetRightButton, args})
+
+            Assert.Equal(1, characterForm.SelectedElement.Offsets("chara").X)
+            Assert.Contains("X : 1", characterForm.OffsetLabel.Text)
+            Assert.NotEqual(Grey.ToArgb(), PreviewPixel(EdgePoint).ToArgb())
+            Assert.Equal(Grey.ToArgb(), PreviewPixel(New Point(BodyBox.Right, EdgePoint.Y)).ToArgb())
+        Finally
+            CloseMainForm(form)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TagButtonsCheckAllOrNoTags()
+        Dim form = StartOnSample()
+        Try
+            Pump()
+            Dim filter = MainFormManager.CategoryPartFilterForm
+            Assert.Equal(2, MainFormManager.ElementsForm.ElementsListView.Items.Count)
+
+            filter.TagSelectNoneButton.PerformClick()
+            Pump(100)
+
+            Assert.Empty(filter.TagsCheckedListBox.CheckedIndices)
+            Assert.Empty(MainFormManager.SelectedTags)
+            Assert.False(MainFormManager.EmptyTagSelected)
+            Assert.Equal(0, MainFormManager.ElementsForm.ElementsListView.Items.Count)
+
+            filter.TagSelectAllButton.PerformClick()
+            Pump(100)
+
+            Assert.Equal(filter.TagsCheckedListBox.Items.Count, filter.TagsCheckedListBox.CheckedIndices.Count)
+            Assert.True(MainFormManager.EmptyTagSelected)
+            Assert.Equal(2, MainFormManager.ElementsForm.ElementsListView.Items.Count)
+        Finally
+            CloseMainForm(form)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub RandomCharacterHoldsElementsOfTheCategorysParts()
+        Dim form = StartOnSample()
+        Try
+            Pump()
+            MainFormManager.CategoryPartFilterForm.CategoriesListBox.SelectedIndex = 1
+
+            form.RandomCharacterToolStripMenuItem.PerformClick()
+
+            Dim parts = CharacterHandler.CurrentCharacter().Elements.Select(Function(e) e.Resource.Part).OrderBy(Function(p) p).ToList()
+            Assert.Equal({"Body", "Hat"}, parts)
+            Assert.Equal(2, MainFormManager.CharacterForm.ElementsListView.Items.Count)
+        Finally
+            CloseMainForm(form)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub RulesAreSavedLoadedBackAndApplied()
+        Dim form = StartOnSample()
+        Dim rules As New RandomizationRulesForm()
+        Try
+            Pump()
+            rules.Show(form)
+            Pump(100)
+            rules.PartsListView.Items(0).Selected = True
+            Pump()
+            rules.SetProbabilityTo0ToolStripMenuItem.PerformClick()
+            Dim rulesPath = Path.GetFullPath("rules.rxgr3")
+
+            AnswerFileDialog(rulesPath)
+            rules.SaveRulesButton.PerformClick()
+            AnswerMessageBox("Yes")
+            rules.ResetRulesButton.PerformClick()
+            Assert.Equal("100 %", rules.PartsListView.Items(0).SubItems(1).Text)
+            AnswerFileDialog(rulesPath)
+            rules.LoadRulesButton.PerformClick()
+
+            Assert.Equal("0 %", rules.PartsListView.Items(0).SubItems(1).Text)
+            rules.ApplyButton.PerformClick()
+            Assert.Equal(0, database.Randomizer.PartProbabilities("Body"))
+            Assert.Equal(0, DatabaseHandler.LoadDatabase().Randomizer.PartProbabilities("Body"))
+        Finally
+            rules.Dispose()
+            CloseMainForm(form)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ExportedPictureHasTheSheetSizeAndTheElement()
+        Dim form = StartOnSample()
+        Dim export As New ExportPicturesForm(MainFormManager.SelectedConfigurationKey())
+        Try
+            Pump()
+            AddSelectedResource()
+            ChooseGradient("Peach")
+            export.Show(form)
+            Pump(100)
+
+            export.TemplateConfigurationComboBox.SelectedIndex = 1
+            Dim picturePath = Path.GetFullPath("faces.png")
+            AnswerFileDialog(picturePath)
+            export.SavePictureButton.PerformClick()
+
+            Using sheet As New Bitmap(picturePath)
+                Assert.Equal(New Size(4 * 32, 2 * 32), sheet.Size)
+                Assert.Equal(database.Gradients("Peach").ColorTrueArray()(255 - Grey.R).ToColor().ToArgb(), sheet.GetPixel(MaskPoint.X, MaskPoint.Y).ToArgb())
+                Assert.Equal(0, sheet.GetPixel(32 + MaskPoint.X, MaskPoint.Y).A)
+            End Using
+        Finally
+            export.Dispose()
+            CloseMainForm(form)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SecondNewCharacterStartsEmpty()
+        Dim form = StartOnSample()
+        Try
+            Pump()
+            AddSelectedResource()
+
+            form.NewToolStripMenuItem.PerformClick()
+
+            Assert.Empty(CharacterHandler.CurrentCharacter().Elements)
+            Assert.Equal(0, MainFormManager.CharacterForm.ElementsListView.Items.Count)
+            Assert.Equal("RPG Maker Extended Generator - New character", form.Text.TrimEnd(ChrW(0), " "c))
+        Finally
+            CloseMainForm(form)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CleaningDropsPartsNoLongerInTheDatabase()
+        NewWorkingFolder()
+        Dim db As New RMXGEN_Database()
+        db.Parts.AddPart("Body", "Body")
+        db.Parts.AddPart("Hat", "Hat")
+        db.AddCategory("Female")
+        db.AddPartToCategory("Female", "Body")
+        db.AddPartToCategory("Female", "Hat")
+        db.CleanRandomizer()
+        db.Parts.DeletePart("Hat")
+
+        db.CleanCategories()
+        db.CleanRandomizer()
+
+        Assert.Equal({"Body"}, db.Categories("Female").Parts)
+        Assert.Equal({"Body"}, db.Randomizer.PartProbabilities.Keys)
+    End Sub
+
+End Class
