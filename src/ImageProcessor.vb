@@ -851,9 +851,10 @@ Module ImageProcessor
         Dim height As Integer = bmp.Height
         ' Output keeps the source size, so rotated corners outside it are cut off and uncovered
         ' areas stay transparent. Resolution is copied so DrawImage at a point draws at pixel
-        ' size.
+        ' size. Under Mono a new Bitmap has a resolution of 0, which SetResolution rejects, so
+        ' such a resolution is not copied.
         Dim rotatedBitmap As New Bitmap(width, height)
-        rotatedBitmap.SetResolution(bmp.HorizontalResolution, bmp.VerticalResolution)
+        If bmp.HorizontalResolution > 0 Then rotatedBitmap.SetResolution(bmp.HorizontalResolution, bmp.VerticalResolution)
 
         ' Transforms apply to drawn points in reverse order of the calls: shift by minus half the
         ' size, rotate, shift back. The image therefore turns about its centre, and positive

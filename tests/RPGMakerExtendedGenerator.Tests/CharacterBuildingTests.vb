@@ -80,6 +80,17 @@ Public Class CharacterBuildingTests
                End Sub)
     End Sub
 
+    ''' <summary>
+    ''' Presses and releases one of the offset or rotation buttons, whose handlers act on mouse
+    ''' up rather than on click.
+    ''' </summary>
+    Private Shared Sub PressAndRelease(button As Button)
+        Dim args As New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)
+        For Each handler In {"OffsetRotationButton_MouseDown", "OffsetRotationButton_MouseUp"}
+            GetType(CharacterForm).GetMethod(handler, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(MainFormManager.CharacterForm, {button, args})
+        Next
+    End Sub
+
     <Fact>
     Public Sub AddedElementIsDrawnInThePreview()
         Dim form = StartOnSample()
@@ -146,17 +157,37 @@ Public Class CharacterBuildingTests
             Pump()
             AddSelectedResource()
             Dim characterForm = MainFormManager.CharacterForm
-            Dim args As New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)
-            Dim press = GetType(CharacterForm).GetMethod("OffsetRotationButton_MouseDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
-            Dim release = GetType(CharacterForm).GetMethod("OffsetRotationButton_MouseUp", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
 
-            press.Invoke(characterForm, {characterForm.OffsetRightButton, args})
-            release.Invoke(characterForm, {characterForm.OffsetRightButton, args})
+            PressAndRelease(characterForm.OffsetRightButton)
 
             Assert.Equal(1, characterForm.SelectedElement.Offsets("chara").X)
             Assert.Contains("X : 1", characterForm.OffsetLabel.Text)
             Assert.NotEqual(Grey.ToArgb(), PreviewPixel(EdgePoint).ToArgb())
             Assert.Equal(Grey.ToArgb(), PreviewPixel(New Point(BodyBox.Right, EdgePoint.Y)).ToArgb())
+        Finally
+            CloseMainForm(form)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TileRotationTurnsTheTileClickedInThePreview()
+        Dim form = StartOnSample()
+        Try
+            Pump()
+            AddSelectedResource()
+            Dim characterForm = MainFormManager.CharacterForm
+            Dim click = GetType(PreviewForm).GetMethod("PreviewPictureBox_MouseClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+            MainFormManager.PreviewForm.TileEditionCheckBox.Checked = True
+            click.Invoke(MainFormManager.PreviewForm, {MainFormManager.PreviewForm.PreviewPictureBox, New MouseEventArgs(MouseButtons.Left, 1, 36, 10, 0)})
+
+            For turn = 1 To 18
+                PressAndRelease(characterForm.RotationRightButton)
+            Next
+
+            Assert.Equal(90, characterForm.SelectedElement.TileRotation("chara")("2,1"))
+            Assert.Equal(Grey.ToArgb(), PreviewPixel(New Point(24 + 4, 9)).ToArgb())
+            Assert.NotEqual(Grey.ToArgb(), PreviewPixel(New Point(24 + 9, 20)).ToArgb())
+            Assert.Equal(Grey.ToArgb(), PreviewPixel(New Point(9, 20)).ToArgb())
         Finally
             CloseMainForm(form)
         End Try
