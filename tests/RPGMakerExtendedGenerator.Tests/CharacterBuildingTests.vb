@@ -14,6 +14,8 @@ Public Class CharacterBuildingTests
     Private Shared Function StartOnSample() As MainForm
         NewWorkingFolder()
         WriteSampleDatabase()
+        ' A global that MainFormManager.Initialize leaves as the last test set it.
+        MainFormManager.TileEdition = False
         Return StartMainForm()
     End Function
 
