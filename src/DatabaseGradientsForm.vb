@@ -375,7 +375,7 @@ Public Class DatabaseGradientsForm
             debugCodeFlagFilterGradientsComboBox = True
             ' The previous filter is a key but Items hold values. The match relies on keys and
             ' values being equal.
-            If (selectedCategory IsNot Nothing) And (FilterGradientsComboBox.Items.Contains(selectedCategory)) Then
+            If (selectedCategory IsNot Nothing) AndAlso (FilterGradientsComboBox.Items.Contains(selectedCategory)) Then
                 FilterGradientsComboBox.SelectedIndex = FilterGradientsComboBox.Items.IndexOf(selectedCategory)
             Else
                 FilterGradientsComboBox.SelectedIndex = 0

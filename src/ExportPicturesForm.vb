@@ -113,7 +113,8 @@ Public Class ExportPicturesForm
         TemplatesListBox.EndUpdate()
         If TemplatesListBox.Items.Count > 0 Then
             If forcedTemplateKey Then
-                TemplatesListBox.SelectedIndex = templateKeyList.IndexOf(selectedTemplateKey)
+                ' A configuration without that template falls back to its first one.
+                TemplatesListBox.SelectedIndex = Math.Max(0, templateKeyList.IndexOf(selectedTemplateKey))
             Else
                 TemplatesListBox.SelectedIndex = 0
             End If

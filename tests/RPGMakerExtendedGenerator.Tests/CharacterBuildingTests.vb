@@ -136,6 +136,24 @@ Public Class CharacterBuildingTests
     End Sub
 
     <Fact>
+    Public Sub CreateNewGradientsOpensTheGradientEditor()
+        Dim form = StartOnSample()
+        Try
+            Dim opened As Form = Nothing
+            Answer(Function(f) TypeOf f Is DatabaseGradientsForm, Sub(f)
+                                                                      opened = f
+                                                                      f.Close()
+                                                                  End Sub)
+
+            MainFormManager.ColorForm.CreateNewGradientsToolStripMenuItem.PerformClick()
+
+            Assert.IsType(Of DatabaseGradientsForm)(opened)
+        Finally
+            CloseMainForm(form)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub DeletedElementLeavesThePreview()
         Dim form = StartOnSample()
         Try
@@ -273,7 +291,8 @@ Public Class CharacterBuildingTests
     <Fact>
     Public Sub ExportedPictureHasTheSheetSizeAndTheElement()
         Dim form = StartOnSample()
-        Dim export As New ExportPicturesForm(MainFormManager.SelectedConfigurationKey())
+        ' As the preview's context menu opens it, on the selected template ("chara").
+        Dim export As New ExportPicturesForm(MainFormManager.SelectedConfigurationKey(), MainFormManager.SelectedTemplateKey)
         Try
             Pump()
             AddSelectedResource()
