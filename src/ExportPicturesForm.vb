@@ -62,7 +62,7 @@ Public Class ExportPicturesForm
     ''' </summary>
     Public Function TemplatePicture(templateKey As String) As Bitmap
         If Not templatePictures.ContainsKey(templateKey) Then
-            templatePictures(templateKey) = characterPreview.TemplatesPictures(templateKey)
+            templatePictures(templateKey) = characterPreview.TemplatePicture(templateKey)
         End If
         Return templatePictures(templateKey)
     End Function
@@ -113,7 +113,8 @@ Public Class ExportPicturesForm
         TemplatesListBox.EndUpdate()
         If TemplatesListBox.Items.Count > 0 Then
             If forcedTemplateKey Then
-                TemplatesListBox.SelectedIndex = templateKeyList.IndexOf(selectedTemplateKey)
+                ' A configuration without that template falls back to its first one.
+                TemplatesListBox.SelectedIndex = Math.Max(0, templateKeyList.IndexOf(selectedTemplateKey))
             Else
                 TemplatesListBox.SelectedIndex = 0
             End If
