@@ -147,9 +147,9 @@ Public Class ImportResourcePackageRXGE1Panel
             item.SubItems.Add(String.Join(", ", importedResource.Value.Authors))
             Dim indexe_set As HashSet(Of String) = New HashSet(Of String)
             For Each importedResourceFile As KeyValuePair(Of String, RMXGEN_ResourceFile) In importedResource.Value.Files
-                ' MaskID is text; only values above zero count as mask indexes. A non-numeric
-                ' MaskID makes CDbl throw.
-                If CDbl(importedResourceFile.Value.MaskID) > 0 Then
+                ' MaskID is text; only values above zero count as mask indexes. The empty MaskID
+                ' of a mask picture counts as none.
+                If Val(importedResourceFile.Value.MaskID) > 0 Then
                     indexe_set.Add(importedResourceFile.Value.MaskID)
                 End If
             Next
@@ -195,7 +195,7 @@ Public Class ImportResourcePackageRXGE1Panel
             ' items.
             If Not Me.partIndexes.ContainsKey(importedResource.Value.Part) Then Me.partIndexes.Add(importedResource.Value.Part, New HashSet(Of String))
             For Each importedResourceFile As KeyValuePair(Of String, RMXGEN_ResourceFile) In importedResource.Value.Files
-                If CDbl(importedResourceFile.Value.MaskID) > 0 Then
+                If Val(importedResourceFile.Value.MaskID) > 0 Then
                     ' Seeds every positive index with "" so it counts as missing until a mask
                     ' color is assigned to it.
                     If Not Me.settedMaskIndexes.ContainsKey(CInt(importedResourceFile.Value.MaskID)) Then Me.settedMaskIndexes.Add(CInt(importedResourceFile.Value.MaskID), "")
@@ -275,11 +275,11 @@ Public Class ImportResourcePackageRXGE1Panel
         pos.Y += Me.TemplateListView.Location.Y + 2
         Me.MaskColorEditIndexComboBox.Bounds = pos
         ResizeComboBoxToContent(Me.MaskColorEditIndexComboBox)
-        ' Tag is cleared before SelectedIndex is set, so the SelectedIndexChanged handler returns
-        ' early and does not treat this preset as a user choice. The Tag is set again right after,
-        ' so the next change is processed.
+        ' Tag is cleared before SelectedIndex is set to the row's current entry, so the
+        ' SelectedIndexChanged handler returns early and does not treat this preset as a user
+        ' choice. The Tag is set again right after, so the next change is processed.
         Me.MaskColorEditIndexComboBox.Tag = Nothing
-        Me.MaskColorEditIndexComboBox.SelectedIndex = If(item.Text = "Files", 0, 1)
+        Me.MaskColorEditIndexComboBox.SelectedIndex = Me.maskIndexesComboList.IndexOf(If(item.Text = UnsetMaskIndexString, -1, CInt(item.Text)))
         Me.MaskColorEditIndexComboBox.Tag = item
         Me.MaskColorEditIndexComboBox.Visible = True
         Me.MaskColorEditIndexComboBox.BringToFront()

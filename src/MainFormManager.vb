@@ -347,17 +347,20 @@ Public Module MainFormManager
         SelectedCharacterElementIndex = -1
         CharacterForm.SelectedElement = Nothing
 
-        'Disposing current character
-        If CharacterHandler.CurrentCharacter IsNot Nothing Then
-            CharacterHandler.CurrentCharacter().Dispose()
-            characterPreview.Dispose()
-        End If
+        'Keeping current character: it is disposed only once the import replaced it
+        Dim previousCharacter As RMXGEN_Character = CharacterHandler.CurrentCharacter
 
         'Import of character and/or set
         Dim warnings As List(Of String) = OldCharacterHandlerV01.OpenCharacterRXGC1(filePath)
-        ' A character imported from another format counts as modified, so the title shows '*'
-        ' until it is saved.
-        CharacterModified = True
+        If CharacterHandler.CurrentCharacter IsNot previousCharacter Then
+            If previousCharacter IsNot Nothing Then
+                previousCharacter.Dispose()
+                characterPreview.Dispose()
+            End If
+            ' A character imported from another format counts as modified, so the title shows '*'
+            ' until it is saved.
+            CharacterModified = True
+        End If
 
         'Unlocking form
         PostOpenAddCharacter(warnings)
@@ -379,15 +382,18 @@ Public Module MainFormManager
         SelectedCharacterElementIndex = -1
         CharacterForm.SelectedElement = Nothing
 
-        'Disposing current character
-        If CharacterHandler.CurrentCharacter IsNot Nothing Then
-            CharacterHandler.CurrentCharacter().Dispose()
-            characterPreview.Dispose()
-        End If
+        'Keeping current character: it is disposed only once the import replaced it
+        Dim previousCharacter As RMXGEN_Character = CharacterHandler.CurrentCharacter
 
         'Import of character and/or set
         Dim warnings As List(Of String) = OldCharacterHandlerV05.OpenCharacterRXGC2(filePath)
-        CharacterModified = True
+        If CharacterHandler.CurrentCharacter IsNot previousCharacter Then
+            If previousCharacter IsNot Nothing Then
+                previousCharacter.Dispose()
+                characterPreview.Dispose()
+            End If
+            CharacterModified = True
+        End If
 
         'Unlocking form
         PostOpenAddCharacter(warnings)
@@ -409,15 +415,18 @@ Public Module MainFormManager
         SelectedCharacterElementIndex = -1
         CharacterForm.SelectedElement = Nothing
 
-        'Disposing current character
-        If CharacterHandler.CurrentCharacter IsNot Nothing Then
-            CharacterHandler.CurrentCharacter().Dispose()
-            characterPreview.Dispose()
-        End If
+        'Keeping current character: it is disposed only once the import replaced it
+        Dim previousCharacter As RMXGEN_Character = CharacterHandler.CurrentCharacter
 
         'Import of character and/or set
         Dim warnings As List(Of String) = RMMVCharacterHandler.OpenCharacterRMMV(filePath)
-        CharacterModified = True
+        If CharacterHandler.CurrentCharacter IsNot previousCharacter Then
+            If previousCharacter IsNot Nothing Then
+                previousCharacter.Dispose()
+                characterPreview.Dispose()
+            End If
+            CharacterModified = True
+        End If
 
         'Unlocking form
         PostOpenAddCharacter(warnings)
@@ -439,18 +448,22 @@ Public Module MainFormManager
         SelectedCharacterElementIndex = -1
         CharacterForm.SelectedElement = Nothing
 
-        'Disposing current character
-        If CharacterHandler.CurrentCharacter IsNot Nothing Then
-            CharacterHandler.CurrentCharacter().Dispose()
-            characterPreview.Dispose()
-        End If
+        'Keeping current character: it is disposed only once the import replaced it
+        Dim previousCharacter As RMXGEN_Character = CharacterHandler.CurrentCharacter
 
         'Import of character and/or set
         Dim warnings As List(Of String) = RMMZCharacterHandler.OpenCharacterRMMZ(filePath)
-        CharacterModified = True
+        If CharacterHandler.CurrentCharacter IsNot previousCharacter Then
+            If previousCharacter IsNot Nothing Then
+                previousCharacter.Dispose()
+                characterPreview.Dispose()
+            End If
+            CharacterModified = True
+        End If
 
         'Unlocking form
-        PostOpenAddCharacter(warnings)
+        ' The reader returns Nothing when the file's gender has no category.
+        PostOpenAddCharacter(If(warnings, New List(Of String)))
 
         Logger.DebugEnd("MainFormManager.ImportCharacterRMMZ()", False)
 
@@ -537,9 +550,9 @@ Public Module MainFormManager
 
         Dim loadedData As DatabaseHandler.RMXGEN_ImportedDatabaseData = DatabaseHandler.ImportDatabaseRXGD3(filePath)
         DatabaseHandler.RefreshDatabaseFromImported(loadedData)
-        ' The panels are rebuilt after the database refresh so that they list the imported
-        ' categories, parts, tags and templates.
-        SetupGUI()
+        ' The panels and the preview are rebuilt after the database refresh so that they show the
+        ' imported categories, parts, tags, templates and gradients.
+        Reinitialize()
 
         If loadedData.warnings.Count > 0 Then
             ' The warnings are copied with ToList before sorting, so loadedData.warnings keeps its
