@@ -107,6 +107,8 @@ Public Class ImportResourcePackageForm
 
     Private Sub PostImportRXGE1()
         PostImport()
+        ' A file that the reader refused gives no package to show.
+        If Me.importedData Is Nothing Then Return
         Me.RXGEPanel.SuspendLayout()
         RXGE1Panel = Nothing
 

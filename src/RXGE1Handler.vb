@@ -11,7 +11,8 @@ Module RXGE1Handler
     Private Const RXGEVersion As Integer = 1
 
     ''' <summary>
-    ''' Returns Nothing if the file doesn't exist, or after a message if the header can't be read.
+    ''' Returns Nothing if the file doesn't exist, or after a message if the header can't be read or
+    ''' the reader gives no package (the oldest format's reader reads none).
     ''' </summary>
     Public Function LoadRXGE1(path As String, progress As IProgress(Of Tuple(Of Integer, String))) As RXGEPackage
         If File.Exists(path) = False Then Return Nothing
@@ -23,12 +24,14 @@ Module RXGE1Handler
             rxgeVersion = GetRXGE1Version(strmB)
         End Using
 
+        Dim package As RXGEPackage = Nothing
         If rxgeVersion IsNot Nothing Then
-            If rxgeVersion = DefaultOldestVersion Then Return ReadRXGE1Oldest(path, progress) Else Return ReadRXGE1Newest(path, progress)
-        Else
-            MessageBox.Show("There was an error while reading the RXGE1 file. Please make sure you've selected a file with the appropriate format.", "Error while reading RXGE1", MessageBoxButtons.OK, MessageBoxIcon.Information)
-            Return Nothing
+            If rxgeVersion = DefaultOldestVersion Then package = ReadRXGE1Oldest(path, progress) Else package = ReadRXGE1Newest(path, progress)
         End If
+        If package Is Nothing Then
+            MessageBox.Show("There was an error while reading the RXGE1 file. Please make sure you've selected a file with the appropriate format.", "Error while reading RXGE1", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        End If
+        Return package
     End Function
 
     ''' <summary>

@@ -145,22 +145,29 @@ Public Module ImportWorld
 
     ''' <summary>
     ''' Runs File > Import > resource package on the file and hands the import window, once loaded,
-    ''' to inspect; then closes it.
+    ''' to inspect; then closes it. Message boxes (the reader shows them from its loading thread)
+    ''' are closed; their titles are returned.
     ''' </summary>
-    Public Sub ImportPackage(filePath As String, inspect As Action(Of ImportResourcePackageForm))
+    Public Function ImportPackage(filePath As String, inspect As Action(Of ImportResourcePackageForm)) As List(Of String)
         Dim inspected = False
+        Dim messages As New List(Of String)
         Answering(Sub(f)
-                      If TypeOf f Is ImportResourcePackageForm AndAlso f.Text = "RPG Maker Extended Generator - Import resource package" Then
+                      If TypeOf f Is ImportResourcePackageForm Then
+                          If f.Text <> "RPG Maker Extended Generator - Import resource package" Then Return
                           inspected = True
                           Try
                               inspect(DirectCast(f, ImportResourcePackageForm))
                           Finally
                               f.Close()
                           End Try
+                      ElseIf Not messages.Contains(f.Text) Then
+                          messages.Add(f.Text)
+                          f.BeginInvoke(New MethodInvoker(AddressOf f.Close))
                       End If
                   End Sub, Sub() MainFormManager.ImportRXGE(filePath))
         Assert.True(inspected)
-    End Sub
+        Return messages
+    End Function
 
     Public Function Field(Of T)(target As Object, name As String) As T
         Return DirectCast(target.GetType().GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(target), T)
@@ -421,6 +428,8 @@ Public Class ImportTests
             Assert.StartsWith("Missing category to load character", shown(0))
             ImportShowing(Sub() MainFormManager.ImportCharacterRMMV(mv), "CancelImport")
             ImportShowing(Sub() MainFormManager.ImportCharacterRXGC1(old))
+            Dim messages = ImportPackage(WriteText("text.rxge", "Just a text file"), Sub(f) Assert.Empty(f.RXGEPanel.Controls))
+            Assert.Equal({"Error while reading RXGE1"}, messages)
 
             Assert.Same(current, CharacterHandler.CurrentCharacter())
             Assert.Equal({"MV_Male_Body_p01"}, ListedElements())
