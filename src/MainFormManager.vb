@@ -550,8 +550,9 @@ Public Module MainFormManager
 
         Dim loadedData As DatabaseHandler.RMXGEN_ImportedDatabaseData = DatabaseHandler.ImportDatabaseRXGD3(filePath)
         DatabaseHandler.RefreshDatabaseFromImported(loadedData)
-        ' The panels and the preview are rebuilt after the database refresh so that they show the
-        ' imported categories, parts, tags, templates and gradients.
+        ' The character's elements are rebuilt on the imported templates, then the panels and the
+        ' preview, so that they show the imported categories, parts, tags, templates and gradients.
+        CharacterHandler.ReloadCharacter()
         Reinitialize()
 
         If loadedData.warnings.Count > 0 Then

@@ -389,6 +389,8 @@ Public Class ImportTests
         DatabaseHandler.SaveDatabase(db)
         Dim form = StartMainForm()
         Try
+            CharacterHandler.CurrentCharacter().AddElementFromResource(Program.database.OrganizedResources("Cape"))
+            MainFormManager.RefreshCharacterPanel()
             Dim shown = ImportShowing(Sub() MainFormManager.ImportDatabaseRXGD3(file))
 
             Assert.Equal({"Male", "Female", "Kid"}, Program.database.Categories.Keys)
@@ -405,6 +407,10 @@ Public Class ImportTests
             Assert.Equal({"Male", "Female", "Kid"}, MainFormManager.CategoryPartFilterForm.CategoriesListBox.Items.Cast(Of String))
             Assert.Equal("Regular", DirectCast(MainFormManager.PreviewForm.TemplateConfigurationComboBox.SelectedItem, RMXGEN_TemplateConfiguration).Name)
             Assert.Equal(48, MainFormManager.PreviewForm.PreviewPictureBox.Image.Width)
+            ' The character's element now has the imported template's offsets, which selecting it shows.
+            MainFormManager.CharacterForm.ElementsListView.Items(0).Selected = True
+            Assert.Same(Element("Cape"), MainFormManager.CharacterForm.SelectedElement)
+            Assert.True(Element("Cape").Offsets.ContainsKey("FG"))
         Finally
             CloseMainForm(form)
         End Try
