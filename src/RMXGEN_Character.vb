@@ -84,9 +84,10 @@ Public Class RMXGEN_Character
     End Function
 
     Public Sub Reload()
-        ' Snapshot the current parts before the list is replaced, so their colors and offsets can
-        ' be copied onto the rebuilt parts.
-        Dim __origColor As RMXGEN_Character = Me.Clone
+        ' The current parts are kept aside before the list is replaced, so their colors and offsets
+        ' can be copied onto the rebuilt parts. They are not cloned: a clone needs every template
+        ' of the parts to still exist, which a changed database may not have.
+        Dim __origColor As New RMXGEN_Character With {.Elements = Me.Elements}
         Me.Elements = New List(Of RMXGEN_CharacterElement)
 
         For Each ce As RMXGEN_CharacterElement In __origColor.Elements

@@ -12,7 +12,8 @@ Public Module ImportWorld
     ''' categories Male, Female and Kid; the 48×48 template FG (Files colouring, layers Hair over
     ''' Body) in the configuration Regular; mask colours Hair and Skin (propagated); four gradients;
     ''' the resources MV_&lt;Category&gt;_&lt;Part&gt;_p0N and MZ_&lt;Category&gt;_&lt;Part&gt;_N, N = 1 to 3,
-    ''' each one grey picture whose file is coloured by mask Hair or Skin.
+    ''' each one grey picture whose file is coloured by mask Hair or Skin, and an icon picture (the
+    ''' element list draws missing icons on several threads at once, which crashes libgdiplus).
     ''' </summary>
     Public Sub WriteImportDatabase()
         Dim db As New RMXGEN_Database()
@@ -44,8 +45,10 @@ Public Module ImportWorld
                         Dim name = If(prefix = "MV", $"MV_{category}_{part}_p{n:D2}", $"MZ_{category}_{part}_{n}")
                         Dim resource As New RMXGEN_Resource(name) With {.Part = part, .Categories = New List(Of String) From {category}}
                         resource.Files.TryAdd(name, New RMXGEN_ResourceFile With {.Name = name, .Template = "FG", .Layer = part.Replace("Front", ""), .MaskID = If(part = "Body", "Skin", "Hair"), .FileNumber = 1})
+                        resource.Files.TryAdd(name & "_icon", New RMXGEN_ResourceFile With {.Name = name, .Template = "icon"})
                         db.Resources.TryAdd(name, resource)
                         WritePicture(Path.Combine("resources", name, name & ".png"), part, n)
+                        WritePicture(Path.Combine("resources", name, name & "_icon.png"), part, n)
                     Next
                 Next
             Next
@@ -100,7 +103,13 @@ Public Module ImportWorld
     Public Sub Answering(answer As Action(Of Form), action As Action)
         Dim timer As New Timer With {.Interval = 50}
         AddHandler timer.Tick, Sub()
-                                   For Each f In Application.OpenForms.Cast(Of Form).ToList()
+                                   Dim forms As List(Of Form)
+                                   Try
+                                       forms = Application.OpenForms.Cast(Of Form).ToList()
+                                   Catch ex As InvalidOperationException
+                                       Return ' a form opened on the reader's thread meanwhile: next tick
+                                   End Try
+                                   For Each f In forms
                                        If f.TopLevel AndAlso f.Visible AndAlso Not TypeOf f Is MainForm Then answer(f)
                                    Next
                                End Sub
@@ -385,6 +394,7 @@ Public Class ImportTests
         Dim cape As New RMXGEN_Resource("Cape") With {.Part = "Cloak", .Categories = New List(Of String) From {"Elf"}}
         cape.Files.TryAdd("Cape", New RMXGEN_ResourceFile With {.Name = "Cape", .Template = "SV", .Layer = "Base", .MaskID = "Red", .FileNumber = 1})
         db.Resources.TryAdd("Cape", cape)
+        db.AddTemplate("SV", New RMXGEN_Template("SV", "Side view", 96, 96))
         Directory.CreateDirectory("data")
         DatabaseHandler.SaveDatabase(db)
         Dim form = StartMainForm()
@@ -407,7 +417,7 @@ Public Class ImportTests
             Assert.Equal({"Male", "Female", "Kid"}, MainFormManager.CategoryPartFilterForm.CategoriesListBox.Items.Cast(Of String))
             Assert.Equal("Regular", DirectCast(MainFormManager.PreviewForm.TemplateConfigurationComboBox.SelectedItem, RMXGEN_TemplateConfiguration).Name)
             Assert.Equal(48, MainFormManager.PreviewForm.PreviewPictureBox.Image.Width)
-            ' The character's element now has the imported template's offsets, which selecting it shows.
+            ' The character's element is rebuilt on the imported templates, which selecting it shows.
             MainFormManager.CharacterForm.ElementsListView.Items(0).Selected = True
             Assert.Same(Element("Cape"), MainFormManager.CharacterForm.SelectedElement)
             Assert.True(Element("Cape").Offsets.ContainsKey("FG"))
