@@ -39,6 +39,7 @@ Public Class PreviewForm
         DebugTriggerFlagByCode_TemplateConfigurationComboBox = True
         TemplateConfigurationComboBox.BeginUpdate()
         TemplateConfigurationComboBox.Items.Clear()
+        templateConfigurationKeyList.Clear()
         For Each kvp As KeyValuePair(Of String, RMXGEN_TemplateConfiguration) In database.TemplateConfigurations
             templateConfigurationKeyList.Add(kvp.Key)
             TemplateConfigurationComboBox.Items.Add(kvp.Value)
