@@ -426,7 +426,7 @@ Public Class DatabaseCategoriesForm
         Next
         ' A part that pointed at the removed category keeps its randomizer entry with "" as its
         ' category, the same value new parts receive.
-        For Each ck In myRandomizer.PartCategories.Keys
+        For Each ck In myRandomizer.PartCategories.Keys.ToList
             If myRandomizer.PartCategories(ck) = key Then
                 myRandomizer.PartCategories(ck) = ""
             End If
@@ -450,7 +450,7 @@ Public Class DatabaseCategoriesForm
                     rs.Categories.Add(newKey)
                 End If
             Next
-            For Each ck In myRandomizer.PartCategories.Keys
+            For Each ck In myRandomizer.PartCategories.Keys.ToList
                 If myRandomizer.PartCategories(ck) = oldKey Then
                     myRandomizer.PartCategories(ck) = newKey
                 End If

@@ -375,7 +375,7 @@ Public Class DatabaseGradientsForm
             debugCodeFlagFilterGradientsComboBox = True
             ' The previous filter is a key but Items hold values. The match relies on keys and
             ' values being equal.
-            If (selectedCategory IsNot Nothing) And (FilterGradientsComboBox.Items.Contains(selectedCategory)) Then
+            If (selectedCategory IsNot Nothing) AndAlso (FilterGradientsComboBox.Items.Contains(selectedCategory)) Then
                 FilterGradientsComboBox.SelectedIndex = FilterGradientsComboBox.Items.IndexOf(selectedCategory)
             Else
                 FilterGradientsComboBox.SelectedIndex = 0
@@ -942,6 +942,7 @@ Public Class DatabaseGradientsForm
         If hasAnythingChanged Then
             Program.database.OverwriteGradientCategories(Me.myGradientCategories)
             Program.database.OverwriteGradients(Me.myGradients)
+            Program.database.RegenerateGradientIcons()
             Program.database.OverwriteMaskColors(Me.myMaskColors)
 
             CharacterHandler.SetCurrentCharacter(DirectCast(myCharacter.Clone(), RMXGEN_Character))
@@ -1519,14 +1520,14 @@ Public Class DatabaseGradientsForm
         ' The working character stores gradient keys as mask colour values, so references to the
         ' old name are rewritten. Otherwise the character would point at a gradient that no longer
         ' exists after Apply.
-        For Each t As KeyValuePair(Of String, String) In myCharacter.PropagatedMaskColors
+        For Each t As KeyValuePair(Of String, String) In myCharacter.PropagatedMaskColors.ToList
             If t.Value = oldValue Then
                 myCharacter.PropagatedMaskColors(t.Key) = newValue
             End If
         Next
 
         For Each t As RMXGEN_CharacterElement In myCharacter.Elements
-            For Each t2 As KeyValuePair(Of String, String) In t.MaskColors
+            For Each t2 As KeyValuePair(Of String, String) In t.MaskColors.ToList
                 If t2.Value = oldValue Then
                     t.MaskColors(t2.Key) = newValue
                 End If

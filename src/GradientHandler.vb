@@ -138,11 +138,11 @@ Module GradientHandler
                                 colors.Add(pixelValue, pixelColor)
                             End If
                         Next
-                        gradients.Add(New RMXGEN_Gradient(gradientCategory, gradientName, colors))
+                        gradients.Add(New RMXGEN_Gradient(gradientName, gradientCategory, colors))
                     Else
                         gradientType = RMXGEN_Gradient.RMXGEN_GradientType.Imported
                         ' Non-generated gradients are rebuilt from the stored path.
-                        gradients.Add(New RMXGEN_Gradient(gradientCategory, gradientName, gradientPath))
+                        gradients.Add(New RMXGEN_Gradient(gradientName, gradientCategory, gradientPath))
                     End If
                 Next
             End Using

@@ -20,8 +20,8 @@ Public Class RMXGEN_Database
     Public Property Resources As New Concurrent.ConcurrentDictionary(Of String, RMXGEN_Resource)
     Public Property OrganizedResources As New Dictionary(Of String, RMXGEN_OrganizedResource)
     'Collection in-memory de gradients générés par le module de modification de gradient et servant aux outils de fusion
-    Public Property GeneratedBorderlessGradientIcons16 As Dictionary(Of String, Bitmap)
-    Public Property GeneratedBorderedGradientIcons24 As Dictionary(Of String, Bitmap)
+    Public Property GeneratedBorderlessGradientIcons16 As New Dictionary(Of String, Bitmap)
+    Public Property GeneratedBorderedGradientIcons24 As New Dictionary(Of String, Bitmap)
 
     Public Function CloneParts() As RMXGEN_Parts
         Return Parts.Clone()
