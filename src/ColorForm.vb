@@ -151,6 +151,9 @@ Public Class ColorForm
         ' Add all gradients
         For Each keyValuePair As KeyValuePair(Of String, RMXGEN_Gradient) In Program.database.Gradients
             Dim category As String = keyValuePair.Value.Category
+            ' A gradient whose category has no tab (an orphan, which the gradient editor warns of)
+            ' cannot be selected, so it is not listed.
+            If Not listViewControls.ContainsKey(category) Then Continue For
             Dim icon As Bitmap
             If Program.database.GeneratedBorderedGradientIcons24.ContainsKey(keyValuePair.Key) Then
                 icon = Program.database.GeneratedBorderedGradientIcons24(keyValuePair.Key)
@@ -158,8 +161,6 @@ Public Class ColorForm
                 icon = keyValuePair.Value.Icon(24, True)
             End If
             GradientsImageList.Images.Add(keyValuePair.Value.Name, icon)
-            ' Every gradient's Category must be a key of GradientCategories, or this lookup throws
-            ' KeyNotFoundException.
             imageListControls(category).Images.Add(keyValuePair.Value.Name, icon)
             ' Count - 1 is the index of the icon just added.
             listViewControls(category).Items.Add(keyValuePair.Key, keyValuePair.Value.Name, imageListControls(category).Images.Count - 1)

@@ -43,6 +43,172 @@ Public Class DatabaseEditorTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The gradient keys shown in the main window's colour panel.
+    ''' </summary>
+    Private Shared Function ColorPanelGradients(main As MainForm) As List(Of String)
+        Dim colors = DirectCast(main.ColorPanel.Controls(0), ColorForm)
+        Return colors.GradientTabs.TabPages.Cast(Of TabPage)().SelectMany(Function(p) p.Controls.OfType(Of ListView)()).
+            SelectMany(Function(l) l.Items.Cast(Of ListViewItem)()).Select(Function(i) i.Name).Where(Function(n) n <> "none").ToList()
+    End Function
+
+    <Fact>
+    Public Sub GradientRenamesAreCarriedIntoTheCharacterAndTheColourPanel()
+        NewWorkingFolder()
+        WriteFullDatabase()
+        Dim main = StartMainForm()
+        Try
+            DressCharacterInRed()
+            WhenShown(Of DatabaseGradientsForm)(
+                Sub(f)
+                    SelectOnly(f.GradientListView, 0)
+                    f.RenameGradientButton.PerformClick()
+                    f.EditGradientLabelTextBox.Text = "Crimson"
+                    CallPrivate(f, "EditGradientLabelTextBox_Leave", f.EditGradientLabelTextBox, EventArgs.Empty)
+                    SelectOnly(f.GradientListView, 1)
+                    f.RenameGradientButton.PerformClick()
+                    f.EditGradientLabelTextBox.Text = "Red"
+                    CallPrivate(f, "EditGradientLabelTextBox_Leave", f.EditGradientLabelTextBox, EventArgs.Empty)
+                    f.ApplyButton.PerformClick()
+                End Sub)
+            Run(Sub() main.GradientsToolStripMenuItem.PerformClick())
+
+            Assert.Equal({"Crimson", "Red"}, LoadData(Of Dictionary(Of String, RMXGEN_Gradient_JSON))("gradient.json").Keys.OrderBy(Function(k) k))
+            Dim character = CharacterHandler.CurrentCharacter()
+            Assert.Equal("Crimson", character.PropagatedMaskColors("HAIR"))
+            Assert.Equal("Crimson", character.Elements(0).MaskColors("EYES"))
+            Assert.Contains("Crimson", ColorPanelGradients(main))
+            Dim newRedIcon = DirectCast(DirectCast(main.ColorPanel.Controls(0), ColorForm).GradientsImageList.Images("Red"), Bitmap).GetPixel(12, 12)
+            Assert.True(newRedIcon.B > newRedIcon.R, "The colour panel shows the old Red's icon for the renamed Blue.")
+        Finally
+            CloseMainForm(main)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub GradientImportFromPngOnAFirstRunCustomDatabase()
+        NewWorkingFolder()
+        Dim picture = Path.GetFullPath("skin.png")
+        Using bmp As New Bitmap(256, 8)
+            For x = 0 To 255
+                For y = 0 To 7
+                    bmp.SetPixel(x, y, If(y < 4, Color.FromArgb(x, 0, 0), Color.FromArgb(0, x, 0)))
+                Next
+            Next
+            bmp.Save(picture, Imaging.ImageFormat.Png)
+        End Using
+        Dim main As MainForm = Nothing
+        WhenShown(Of InitializationForm)(
+            Sub(f)
+                f.MakerListBox.SelectedItem = "Custom"
+                f.StartButton.PerformClick()
+            End Sub)
+        Run(Sub() main = StartMainForm())
+        Try
+            WhenShown(Of DatabaseGradientsForm)(
+                Sub(f)
+                    f.ImportGradientsButton.PerformClick()
+                    f.ApplyButton.PerformClick()
+                End Sub)
+            WhenFileDialog(picture)
+            WhenShown(Of DatabaseGradientImportForm)(Sub(f) f.ImportButton.PerformClick())
+            Run(Sub() main.GradientsToolStripMenuItem.PerformClick())
+
+            Assert.Empty(Messages)
+            Dim gradients = LoadData(Of Dictionary(Of String, RMXGEN_Gradient_JSON))("gradient.json")
+            Assert.Equal({"skin Gradient 1", "skin Gradient 2"}, gradients.Keys)
+            Dim second = New RMXGEN_Gradient(gradients("skin Gradient 2"))
+            Assert.Equal("Other", second.Category)
+            Assert.Equal(200, CInt(second.Data(200).G))
+            Assert.Equal({"skin Gradient 1", "skin Gradient 2"}, ColorPanelGradients(main))
+        Finally
+            CloseMainForm(main)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub GradientImportFromRxgg2KeepsNamesAndCategories()
+        NewWorkingFolder()
+        WriteFullDatabase()
+        Dim pack = Path.GetFullPath("pack.rxgg2")
+        Using writer As New BinaryWriter(File.Create(pack))
+            writer.Write("RXGG2")
+            writer.Write("Pack")
+            writer.Write(2)
+            writer.Write("Hair") : writer.Write("Ocean") : writer.Write("") : writer.Write(True)
+            writer.Write(2)
+            writer.Write(CByte(0)) : writer.Write(Color.White.ToArgb())
+            writer.Write(CByte(255)) : writer.Write(Color.Navy.ToArgb())
+            writer.Write("Other") : writer.Write("Sunset") : writer.Write(String.Concat(Enumerable.Range(0, 256).Select(Function(i) "#" & Color.FromArgb(255, i, 0).ToArgb()))) : writer.Write(False)
+        End Using
+        Dim main = StartMainForm()
+        Try
+            WhenShown(Of DatabaseGradientsForm)(
+                Sub(f)
+                    f.ImportGradientsButton.PerformClick()
+                    f.ApplyButton.PerformClick()
+                End Sub)
+            WhenFileDialog(pack)
+            WhenShown(Of DatabaseGradientImportForm)(Sub(f) f.ImportButton.PerformClick())
+            Run(Sub() main.GradientsToolStripMenuItem.PerformClick())
+
+            Assert.Empty(Messages)
+            Dim gradients = LoadData(Of Dictionary(Of String, RMXGEN_Gradient_JSON))("gradient.json")
+            Assert.Equal("Hair", gradients("Ocean").Category)
+            Assert.Equal("Ocean", gradients("Ocean").Name)
+            Assert.Equal("Other", gradients("Sunset").Category)
+            Assert.Equal(Color.Navy.ToArgb(), New RMXGEN_Gradient(gradients("Ocean")).Data(255).ToColor().ToArgb())
+        Finally
+            CloseMainForm(main)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub GradientExportOfTheTickedOnesImportsBackFromRxgg3()
+        NewWorkingFolder()
+        WriteFullDatabase()
+        Dim pack = Path.GetFullPath("reds.rxgg3")
+        Dim main = StartMainForm()
+        Try
+            WhenShown(Of DatabaseGradientsForm)(
+                Sub(f)
+                    f.ExportGradientsButton.PerformClick()
+                    f.ButtonCancel.PerformClick()
+                End Sub)
+            WhenShown(Of DatabaseGradientExportForm)(
+                Sub(f)
+                    f.GradientListView.Items(1).Checked = False
+                    f.ExportButton.PerformClick()
+                End Sub)
+            WhenFileDialog(pack)
+            Run(Sub() main.GradientsToolStripMenuItem.PerformClick())
+        Finally
+            CloseMainForm(main)
+        End Try
+
+        NewWorkingFolder()
+        WriteEmptyDatabase()
+        main = StartMainForm()
+        Try
+            WhenShown(Of DatabaseGradientsForm)(
+                Sub(f)
+                    f.ImportGradientsButton.PerformClick()
+                    f.ApplyButton.PerformClick()
+                End Sub)
+            WhenFileDialog(pack)
+            WhenShown(Of DatabaseGradientImportForm)(Sub(f) f.ImportButton.PerformClick())
+            Run(Sub() main.GradientsToolStripMenuItem.PerformClick())
+
+            Assert.Empty(Messages)
+            Dim gradients = LoadData(Of Dictionary(Of String, RMXGEN_Gradient_JSON))("gradient.json")
+            Assert.Equal({"Red"}, gradients.Keys)
+            Assert.Equal("Hair", gradients("Red").Category)
+            Assert.Equal(120, CInt(New RMXGEN_Gradient(gradients("Red")).Data(255).R))
+        Finally
+            CloseMainForm(main)
+        End Try
+    End Sub
+
 End Class
 
 ''' <summary>
