@@ -209,6 +209,162 @@ Public Class DatabaseEditorTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub MaskColourKeyRenameIsCarriedIntoTheResourcesAndADuplicateIsRefused()
+        NewWorkingFolder()
+        WriteFullDatabase()
+        Dim main = StartMainForm()
+        Try
+            WhenShown(Of DatabaseMaskColorsForm)(
+                Sub(f)
+                    SelectOnly(f.MaskColorListView, 1)
+                    For Each newKey In {"EYES", "HAIRX"}
+                        f.EditMaskKeyButton.PerformClick()
+                        f.EditLabelTextBox.Text = newKey
+                        CallPrivate(f, "EditLabelTextBox_Leave", f.EditLabelTextBox, EventArgs.Empty)
+                    Next
+                    f.NewMaskButton.PerformClick()
+                    f.EditLabelTextBox.Text = "Skin"
+                    CallPrivate(f, "EditLabelTextBox_Leave", f.EditLabelTextBox, EventArgs.Empty)
+                    f.ApplyButton.PerformClick()
+                End Sub)
+            Run(Sub() main.MaskColorsToolStripMenuItem.PerformClick())
+
+            Assert.Equal({"Mask key EYES is already in use."}, Messages)
+            Dim masks = LoadData(Of Dictionary(Of String, RMXGEN_MaskColor))("maskcolors.json")
+            Assert.Equal({"EYES", "HAIRX", "NewMaskColor1"}, masks.Keys.OrderBy(Function(k) k))
+            Assert.Equal("Hair color", masks("HAIRX").Name)
+            Assert.Equal("Skin", masks("NewMaskColor1").Name)
+            Assert.Equal("HAIRX", LoadData(Of Dictionary(Of String, RMXGEN_Resource))("resource.json")("hair01").Files("w1").MaskID)
+        Finally
+            CloseMainForm(main)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub WarningsListShowsAMaskColourWithoutGradientCategory()
+        NewWorkingFolder()
+        WriteFullDatabase()
+        Dim main = StartMainForm()
+        Try
+            Dim shownWarnings As New List(Of String)
+            WhenShown(Of DatabaseMaskColorsForm)(
+                Sub(f)
+                    f.NewMaskButton.PerformClick()
+                    f.WarningButton.PerformClick()
+                    Dim list = Application.OpenForms.OfType(Of DatabaseWarningsForm)().Single()
+                    shownWarnings.AddRange(list.WarningsListView.Items.Cast(Of ListViewItem)().Select(Function(i) i.SubItems(1).Text))
+                    f.ButtonCancel.PerformClick()
+                End Sub)
+            Run(Sub() main.MaskColorsToolStripMenuItem.PerformClick())
+
+            Assert.Equal({"Mask colors NewMaskColor1 has no associated color category. The color won't be randomized."}, shownWarnings)
+            Assert.Equal({"Are you sure you want to cancel any change you've made?"}, Messages)
+        Finally
+            CloseMainForm(main)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ResourcesApplyWritesTheNewAndRenamedResourcesAndTheirPictures()
+        NewWorkingFolder()
+        WriteFullDatabase()
+        Dim picture = Path.GetFullPath("hat.png")
+        DrawPicture(picture, 48, 48, Color.Green, Color.Transparent)
+        Dim main = StartMainForm()
+        Try
+            WhenShown(Of DatabaseResourcesForm)(
+                Sub(f)
+                    f.NewResourceButton.PerformClick()
+                    f.ResourceEditTextBox.Text = "hat01"
+                    CallPrivate(f, "ResourceEditTextBox_Leave", f.ResourceEditTextBox, EventArgs.Empty)
+                    Pump()
+                    f.CategoriesListView.Items(0).Checked = True
+                    f.EditResourcePartToolStripMenuItem.PerformClick()
+                    f.ResourceEditComboBox.SelectedIndex = 0
+                    f.NewResourceFileButton.PerformClick()
+                    f.FileEditTextBox.Text = "front"
+                    CallPrivate(f, "FileEditTextBox_Leave", f.FileEditTextBox, EventArgs.Empty)
+                    CallPrivate(f, "PreviewPanel_DragDrop", f.PreviewPanel, New DragEventArgs(New DataObject(DataFormats.FileDrop, {picture}), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+                    Pump()
+                    f.FilterNewCheckBox.Checked = False
+                    SelectOnly(f.ResourcesListView, 0)
+                    Pump()
+                    f.EditResourceKeyToolStripMenuItem.PerformClick()
+                    f.ResourceEditTextBox.Text = "hair02"
+                    CallPrivate(f, "ResourceEditTextBox_Leave", f.ResourceEditTextBox, EventArgs.Empty)
+                    f.ApplyButton.PerformClick()
+                End Sub)
+            Run(Sub() main.ResourcesToolStripMenuItem.PerformClick())
+
+            Assert.Empty(Messages)
+            Dim resources = LoadData(Of Dictionary(Of String, RMXGEN_Resource))("resource.json")
+            Assert.Equal({"hair02", "hat01"}, resources.Keys.OrderBy(Function(k) k))
+            Assert.Equal({"Male"}, resources("hat01").Categories)
+            Assert.Equal("hair", resources("hat01").Part)
+            Assert.Equal({"front"}, resources("hat01").Files.Keys)
+            Assert.Equal("hairL", resources("hat01").Files("front").Layer)
+            Assert.Equal("hair02", resources("hair02").Files("w1").Name)
+            Using saved As New Bitmap(Path.Combine("resources", "hat01", "front.png"))
+                Assert.Equal(Color.Green.ToArgb(), saved.GetPixel(24, 24).ToArgb())
+            End Using
+            Assert.True(File.Exists(Path.Combine("resources", "hair02", "f1m.png")))
+            Assert.False(Directory.Exists(Path.Combine("resources", "hair01")))
+            Assert.True(Program.database.OrganizedResources.ContainsKey("hat01"))
+        Finally
+            CloseMainForm(main)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TemplatesApplySavesTemplatesLayersAndConfigurations()
+        NewWorkingFolder()
+        WriteFullDatabase()
+        Dim main = StartMainForm()
+        Try
+            WhenShown(Of DatabaseTemplatesForm)(
+                Sub(f)
+                    SelectOnly(f.TemplateListView, 1)
+                    Pump()
+                    f.EditTemplateKeyButton.PerformClick()
+                    f.TemplateEditTextBox.Text = "walk2"
+                    CallPrivate(f, "TemplateEditTextBox_Leave", f.TemplateEditTextBox, EventArgs.Empty)
+                    f.EditTemplateDimensionButton.PerformClick()
+                    f.TemplateEditTextBox.Text = "96;48"
+                    CallPrivate(f, "TemplateEditTextBox_Leave", f.TemplateEditTextBox, EventArgs.Empty)
+                    f.NewLayerButton.PerformClick()
+                    f.LayerEditTextBox.Text = "beardW"
+                    CallPrivate(f, "LayerEditTextBox_Leave", f.LayerEditTextBox, EventArgs.Empty)
+                    Pump()
+                    f.EditLayerPartButton.PerformClick()
+                    f.LayerEditComboBox.SelectedItem = "body"
+                    f.TabControl1.SelectedIndex = 1
+                    f.NewConfigurationButton.PerformClick()
+                    f.TemplateConfigurationEditTextBox.Text = "walking"
+                    CallPrivate(f, "TemplateConfigurationEditTextBox_Leave", f.TemplateConfigurationEditTextBox, EventArgs.Empty)
+                    Pump()
+                    SelectOnly(f.AvailableTemplatesListView, 1)
+                    Pump()
+                    f.AddToTemplateConfigurationToolStripMenuItem.PerformClick()
+                    f.ApplyButton.PerformClick()
+                End Sub)
+            Run(Sub() main.TemplatesToolStripMenuItem.PerformClick())
+
+            Assert.Empty(Messages)
+            Dim templates = LoadData(Of Dictionary(Of String, RMXGEN_Template))("template.json")
+            Assert.Equal({"face", "walk2"}, templates.Keys.OrderBy(Function(k) k))
+            Assert.Equal(96, templates("walk2").Dimension.X)
+            Assert.Equal({"hairW", "beardW"}, templates("walk2").LayerOrder)
+            Assert.Equal("body", templates("walk2").Layers("beardW").AssociatedPart)
+            Dim configurations = LoadData(Of Dictionary(Of String, RMXGEN_TemplateConfiguration))("templateconfiguration.json")
+            Assert.Equal({"walk2"}, configurations("walking").Templates.Keys)
+            Assert.Equal("walk2", LoadData(Of Dictionary(Of String, RMXGEN_Resource))("resource.json")("hair01").Files("w1").Template)
+            Assert.True(Program.database.OrganizedResources("hair01").Templates.ContainsKey("walk2"))
+        Finally
+            CloseMainForm(main)
+        End Try
+    End Sub
+
 End Class
 
 ''' <summary>
