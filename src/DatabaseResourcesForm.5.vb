@@ -178,6 +178,11 @@ Partial Public Class DatabaseResourcesForm
 
         Dim newKey As String = GetAvailableResourceKey()
         Dim newResource As RMXGEN_Resource = myResources(selectedKey).Clone()
+        ' The copy and its files are named after the new key, whose folder gets their pictures.
+        newResource.Name = newKey
+        For Each copiedFile In newResource.Files.Values
+            copiedFile.Name = newKey
+        Next
         myResources.TryAdd(newKey, newResource)
 
         newResourceKeyList.Add(newKey)
@@ -248,8 +253,9 @@ Partial Public Class DatabaseResourcesForm
         Else
             edit.NewIcon = myResources(selectedKey).ResourceIcon()
         End If
-        ' IconChanged is set in every branch, so the duplicate always carries its own icon edit.
-        edit.IconChanged = True
+        ' Only a pending icon edit of the source has an icon file name to write; an icon file of
+        ' the source is copied with the other files.
+        edit.IconChanged = edit.IconFileName IsNot Nothing
         editedResources(newKey) = edit
 
         completeResourceKeyListNeedsRefresh = True

@@ -533,7 +533,7 @@ Partial Public Class DatabaseTemplatesForm
         possiblePositions.Add(New Rectangle(0, 0, selectedRectangle.Width, selectedRectangle.Height))
         For Each myTemplate In config.Templates.Keys
             If ignoreSelf AndAlso myTemplate = templateKey Then Continue For
-            Dim templateRectangle As Rectangle = config.TemplateRectangle(myTemplate)
+            Dim templateRectangle As Rectangle = config.TemplateRectangle(myTemplates, myTemplate)
             Dim intersection As Rectangle = New Rectangle(0, 0, selectedRectangle.Width, selectedRectangle.Height)
 
             ' These four keep row 0 and only line up horizontally with the other template. The

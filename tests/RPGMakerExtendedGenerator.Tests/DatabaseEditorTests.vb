@@ -266,7 +266,7 @@ Public Class DatabaseEditorTests
     End Sub
 
     <Fact>
-    Public Sub ResourcesApplyWritesTheNewAndRenamedResourcesAndTheirPictures()
+    Public Sub ResourcesApplyWritesTheNewRenamedAndDuplicatedResourcesAndTheirPictures()
         NewWorkingFolder()
         WriteFullDatabase()
         Dim picture = Path.GetFullPath("hat.png")
@@ -290,6 +290,10 @@ Public Class DatabaseEditorTests
                     f.FilterNewCheckBox.Checked = False
                     SelectOnly(f.ResourcesListView, 0)
                     Pump()
+                    f.DuplicateResourceButton.PerformClick()
+                    CallPrivate(f, "ResourceEditTextBox_Leave", f.ResourceEditTextBox, EventArgs.Empty)
+                    SelectOnly(f.ResourcesListView, 0)
+                    Pump()
                     f.EditResourceKeyToolStripMenuItem.PerformClick()
                     f.ResourceEditTextBox.Text = "hair02"
                     CallPrivate(f, "ResourceEditTextBox_Leave", f.ResourceEditTextBox, EventArgs.Empty)
@@ -299,7 +303,9 @@ Public Class DatabaseEditorTests
 
             Assert.Empty(Messages)
             Dim resources = LoadData(Of Dictionary(Of String, RMXGEN_Resource))("resource.json")
-            Assert.Equal({"hair02", "hat01"}, resources.Keys.OrderBy(Function(k) k))
+            Assert.Equal({"NewResource1", "hair02", "hat01"}, resources.Keys.OrderBy(Function(k) k, StringComparer.Ordinal))
+            Assert.Equal("NewResource1", resources("NewResource1").Files("f1m").Name)
+            Assert.True(File.Exists(Path.Combine("resources", "NewResource1", "f1m.png")))
             Assert.Equal({"Male"}, resources("hat01").Categories)
             Assert.Equal("hair", resources("hat01").Part)
             Assert.Equal({"front"}, resources("hat01").Files.Keys)
@@ -346,6 +352,9 @@ Public Class DatabaseEditorTests
                     SelectOnly(f.AvailableTemplatesListView, 1)
                     Pump()
                     f.AddToTemplateConfigurationToolStripMenuItem.PerformClick()
+                    SelectOnly(f.AvailableTemplatesListView, 0)
+                    Pump()
+                    f.AddToTemplateConfigurationToolStripMenuItem.PerformClick()
                     f.ApplyButton.PerformClick()
                 End Sub)
             Run(Sub() main.TemplatesToolStripMenuItem.PerformClick())
@@ -357,7 +366,8 @@ Public Class DatabaseEditorTests
             Assert.Equal({"hairW", "beardW"}, templates("walk2").LayerOrder)
             Assert.Equal("body", templates("walk2").Layers("beardW").AssociatedPart)
             Dim configurations = LoadData(Of Dictionary(Of String, RMXGEN_TemplateConfiguration))("templateconfiguration.json")
-            Assert.Equal({"walk2"}, configurations("walking").Templates.Keys)
+            Assert.Equal({"walk2", "face"}, configurations("walking").Templates.Keys)
+            Assert.Equal(48, configurations("walking").Templates("face").ScreenLocation.Y)
             Assert.Equal("walk2", LoadData(Of Dictionary(Of String, RMXGEN_Resource))("resource.json")("hair01").Files("w1").Template)
             Assert.True(Program.database.OrganizedResources("hair01").Templates.ContainsKey("walk2"))
         Finally
@@ -389,6 +399,10 @@ Friend Module EditorDriver
     Public Sub WhenShown(Of T As Form)(action As Action(Of T))
         steps.Add(New KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form))(
                   Function(f) TypeOf f Is T, Sub(f) action(DirectCast(f, T))))
+    End Sub
+
+    Public Sub WhenShownAny(match As Func(Of Form, Boolean), action As Action(Of Form))
+        steps.Add(New KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form))(match, action))
     End Sub
 
     ''' <summary>
