@@ -114,13 +114,17 @@ Public Class DatabaseCategoriesForm
     End Sub
 
     Private Sub CategoryListView_AfterLabelEdit(sender As Object, e As LabelEditEventArgs) Handles CategoryListView.AfterLabelEdit
-        If e.Label IsNot Nothing Then
-            If Not myCategories.ContainsKey(e.Label) Then
-                ProcessRenameCategory(editedCategoryKey, e.Label)
+        ' Under Mono the large-icon label box keeps the line break of the Enter that ends the edit.
+        ' It is no part of the name, and without it an unchanged name is no new label.
+        Dim label As String = e.Label?.TrimEnd(ControlChars.Lf)
+        If label = editedCategoryKey Then label = Nothing
+        If label IsNot Nothing Then
+            If Not myCategories.ContainsKey(label) Then
+                ProcessRenameCategory(editedCategoryKey, label)
                 UpdateWarnings()
             Else
                 e.CancelEdit = True
-                MessageBox.Show($"Category name {e.Label} is already in use.", "Cannot rename category", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show($"Category name {label} is already in use.", "Cannot rename category", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
         Else
 

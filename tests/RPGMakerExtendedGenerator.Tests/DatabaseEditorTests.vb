@@ -18,7 +18,8 @@ Public Class DatabaseEditorTests
                 Sub(f)
                     SelectOnly(f.CategoryListView, 0)
                     f.RenameCategoryButton.PerformClick()
-                    FinishLabelEdit(f.CategoryListView, "Man")
+                    ' Mono's large-icon label box holds the line break of the Enter that ends the edit.
+                    FinishLabelEdit(f.CategoryListView, "Man" & vbLf)
                     SelectOnly(f.CategoryListView, 1)
                     f.RemoveCategoryButton.PerformClick()
                     f.NewCategoryButton.PerformClick()
