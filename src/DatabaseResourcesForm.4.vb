@@ -308,7 +308,7 @@ Partial Public Class DatabaseResourcesForm
 
 			'Resource tags
 			TagsTextBox.Tag = "refresh"
-			' Joined with vbNewLine to match the Split(vbNewLine) used when tags are saved.
+			' Joined with vbNewLine, one of the line breaks the tags are split on when saved.
 			TagsTextBox.Text = String.Join(vbNewLine, myResources(myKey).Tags.ToArray)
 			TagsTextBox.Enabled = True
 			TagsTextBox.Tag = Nothing
@@ -649,7 +649,7 @@ Partial Public Class DatabaseResourcesForm
 			Dim myTagList As List(Of String)
 			' No trimming or removal of blank lines. An empty box gives a one-item list holding an
 			' empty string.
-			myTagList = newContent.Split(vbNewLine).ToList()
+			myTagList = newContent.Split({vbCrLf, vbLf}, StringSplitOptions.None).ToList()
 			myResources(lastSelectedResourceKey).Tags = myTagList
 
 			'Other actions
@@ -683,7 +683,7 @@ Partial Public Class DatabaseResourcesForm
 			Logger.DebugStart("DatabaseResourcesForm.ProceedAuthorsEdition()", False)
 
 			Dim tempAuthorList As List(Of String)
-			tempAuthorList = newContent.Split(vbNewLine).ToList()
+			tempAuthorList = newContent.Split({vbCrLf, vbLf}, StringSplitOptions.None).ToList()
 			myResources(lastSelectedResourceKey).Authors = tempAuthorList
 
 			'Other actions

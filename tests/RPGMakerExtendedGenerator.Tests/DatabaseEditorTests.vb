@@ -281,6 +281,8 @@ Public Class DatabaseEditorTests
                     CallPrivate(f, "ResourceEditTextBox_Leave", f.ResourceEditTextBox, EventArgs.Empty)
                     Pump()
                     f.CategoriesListView.Items(0).Checked = True
+                    ' Typed under Mono, the lines of a text box are parted by a bare line feed.
+                    f.TagsTextBox.Text = "green" & vbLf & "hat"
                     f.EditResourcePartToolStripMenuItem.PerformClick()
                     f.ResourceEditComboBox.SelectedIndex = 0
                     f.NewResourceFileButton.PerformClick()
@@ -308,6 +310,7 @@ Public Class DatabaseEditorTests
             Assert.Equal("NewResource1", resources("NewResource1").Files("f1m").Name)
             Assert.True(File.Exists(Path.Combine("resources", "NewResource1", "f1m.png")))
             Assert.Equal({"Male"}, resources("hat01").Categories)
+            Assert.Equal({"green", "hat"}, resources("hat01").Tags)
             Assert.Equal("hair", resources("hat01").Part)
             Assert.Equal({"front"}, resources("hat01").Files.Keys)
             Assert.Equal("hairL", resources("hat01").Files("front").Layer)
