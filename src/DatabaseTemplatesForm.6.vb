@@ -133,7 +133,7 @@ Partial Public Class DatabaseTemplatesForm
             newTemplate.Key = newKey
             myTemplates.Add(newKey, newTemplate)
             UpdateTemplateList()
-            TemplateListView.Items(TemplateListView.Items.Count - 1).Selected = True
+            TemplateListView.Items(templateKeyList.IndexOf(newKey)).Selected = True
             hasAnythingChanged = True
             UpdateAvailableTemplateList()
             UpdateWarnings()

@@ -290,9 +290,8 @@ Partial Public Class DatabaseTemplatesForm
         myTemplateConfigurations.Add(configurationKey, New RMXGEN_TemplateConfiguration(configurationKey, configurationKey))
         UpdateTemplateConfigurationList()
 
-        ' The last row is taken to be the new configuration. This relies on
-        ' UpdateTemplateConfigurationList putting the new key at the end.
-        TemplateConfigurationListView.Items(TemplateConfigurationListView.Items.Count - 1).Selected = True
+        ' The new key is not always last: a dictionary fills a slot freed by a rename or removal.
+        TemplateConfigurationListView.Items(templateConfigurationKeyList.IndexOf(configurationKey)).Selected = True
 
         'Ensure saving works
         hasAnythingChanged = True
@@ -313,7 +312,7 @@ Partial Public Class DatabaseTemplatesForm
             myTemplateConfigurations.Add(configurationKey, newConfig)
             UpdateTemplateConfigurationList()
 
-            TemplateConfigurationListView.Items(TemplateConfigurationListView.Items.Count - 1).Selected = True
+            TemplateConfigurationListView.Items(templateConfigurationKeyList.IndexOf(configurationKey)).Selected = True
 
             'Ensure saving works
             hasAnythingChanged = True

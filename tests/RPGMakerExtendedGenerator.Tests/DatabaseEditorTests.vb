@@ -359,6 +359,9 @@ Public Class DatabaseEditorTests
                     SelectOnly(f.AvailableTemplatesListView, 0)
                     Pump()
                     f.AddToTemplateConfigurationToolStripMenuItem.PerformClick()
+                    f.NewConfigurationButton.PerformClick()
+                    f.TemplateConfigurationEditTextBox.Text = "idle"
+                    CallPrivate(f, "TemplateConfigurationEditTextBox_Leave", f.TemplateConfigurationEditTextBox, EventArgs.Empty)
                     f.ApplyButton.PerformClick()
                 End Sub)
             Run(Sub() main.TemplatesToolStripMenuItem.PerformClick())
@@ -370,6 +373,7 @@ Public Class DatabaseEditorTests
             Assert.Equal({"hairW", "beardW"}, templates("walk2").LayerOrder)
             Assert.Equal("body", templates("walk2").Layers("beardW").AssociatedPart)
             Dim configurations = LoadData(Of Dictionary(Of String, RMXGEN_TemplateConfiguration))("templateconfiguration.json")
+            Assert.Equal({"cfg", "idle", "walking"}, configurations.Keys.OrderBy(Function(k) k))
             Assert.Equal({"walk2", "face"}, configurations("walking").Templates.Keys)
             Assert.Equal(48, configurations("walking").Templates("face").ScreenLocation.Y)
             Assert.Equal("walk2", LoadData(Of Dictionary(Of String, RMXGEN_Resource))("resource.json")("hair01").Files("w1").Template)
