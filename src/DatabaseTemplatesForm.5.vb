@@ -442,9 +442,10 @@ Partial Public Class DatabaseTemplatesForm
         End If
     End Sub
 
-    Private Sub AvailableTemplatesListView_MouseClick(sender As Object, e As MouseEventArgs) Handles AvailableTemplatesListView.MouseClick
-        ' Recorded on every click so ItemCheck can tell check box clicks from double-clicks
-        ' elsewhere on the item.
+    Private Sub AvailableTemplatesListView_MouseClick(sender As Object, e As MouseEventArgs) Handles AvailableTemplatesListView.MouseDown
+        ' Recorded on every press so ItemCheck can tell check box clicks from double-clicks
+        ' elsewhere on the item. Mono raises ItemCheck between MouseDown and MouseUp, and no
+        ' MouseClick for a check box click.
         availableTemplateDoubleClickLocation = e.Location
     End Sub
 

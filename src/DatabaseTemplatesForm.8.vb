@@ -425,6 +425,16 @@ Partial Public Class DatabaseTemplatesForm
 
         If IsAnyTemplateConfigurationSelected() Then
 
+            ' A dragged template follows the pointer, never above or left of the sheet.
+            If draggingPreviewTemplate IsNot Nothing Then
+                Dim grab As Point = DirectCast(PreviewTimer.Tag, Point)
+                Dim location As RMXGEN_XY = SelectedTemplateConfiguration().Templates(draggingPreviewTemplate).ScreenLocation
+                location.X = Math.Max(0, e.X - grab.X)
+                location.Y = Math.Max(0, e.Y - grab.Y)
+                hasAnythingChanged = True
+                RefreshPreview()
+            End If
+
             Dim needsRefresh As Boolean = False
             Dim oldMouseOverPointTemplate As String = mouseOverPreviewTemplate
             mouseOverPreviewTemplate = GetMouseOverTemplate(e.Location)
@@ -484,6 +494,11 @@ Partial Public Class DatabaseTemplatesForm
                 selectedPreviewTemplate = myTemplate
                 RefreshPreview()
                 If e.Button = MouseButtons.Left Then
+                    ' Dragging starts here. The timer's Tag keeps where in the template it was
+                    ' grabbed, and is cleared with the drag.
+                    Dim grabbed As RMXGEN_XY = SelectedTemplateConfiguration().Templates(myTemplate).ScreenLocation
+                    draggingPreviewTemplate = myTemplate
+                    PreviewTimer.Tag = New Point(e.X - grabbed.X, e.Y - grabbed.Y)
                 ElseIf e.Button = MouseButtons.Right Then
                     ' Cursor.Position is in screen coordinates, so the menu opens at the pointer
                     ' and not relative to the picture box.
@@ -496,6 +511,12 @@ Partial Public Class DatabaseTemplatesForm
 
 
     Private Sub PreviewPictureBox_MouseUp(sender As Object, e As MouseEventArgs) Handles PreviewPictureBox.MouseUp
+        If draggingPreviewTemplate IsNot Nothing Then
+            draggingPreviewTemplate = Nothing
+            PreviewTimer.Tag = Nothing
+            RefreshAvailableTemplateListViewLine(SelectedAvailableTemplateIndex())
+            UpdateWarnings()
+        End If
     End Sub
 
 

@@ -383,6 +383,36 @@ Public Class DatabaseEditorTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub TemplateConfigurationTakesATickedTemplateAndADraggedPlacement()
+        NewWorkingFolder()
+        WriteFullDatabase()
+        Dim main = StartMainForm()
+        Try
+            WhenShown(Of DatabaseTemplatesForm)(
+                Sub(f)
+                    f.TabControl1.SelectedIndex = 1
+                    Pump()
+                    SelectOnly(f.TemplateConfigurationListView, 0)
+                    Pump()
+                    Dim walkRow = f.AvailableTemplatesListView.Items(1).Bounds
+                    RaiseMouse(f.AvailableTemplatesListView, "OnMouseDown", walkRow.Left + 8, walkRow.Top + 6)
+                    f.AvailableTemplatesListView.Items(1).Checked = True
+                    RaiseMouse(f.PreviewPictureBox, "OnMouseDown", 10, 10)
+                    RaiseMouse(f.PreviewPictureBox, "OnMouseMove", 40, 110)
+                    RaiseMouse(f.PreviewPictureBox, "OnMouseUp", 40, 110)
+                    f.ApplyButton.PerformClick()
+                End Sub)
+            Run(Sub() main.TemplatesToolStripMenuItem.PerformClick())
+
+            Dim placed = LoadData(Of Dictionary(Of String, RMXGEN_TemplateConfiguration))("templateconfiguration.json")("cfg").Templates
+            Assert.Equal({48, 0}, {placed("walk").ScreenLocation.X, placed("walk").ScreenLocation.Y})
+            Assert.Equal({30, 100}, {placed("face").ScreenLocation.X, placed("face").ScreenLocation.Y})
+        Finally
+            CloseMainForm(main)
+        End Try
+    End Sub
+
 End Class
 
 ''' <summary>
@@ -407,10 +437,6 @@ Friend Module EditorDriver
     Public Sub WhenShown(Of T As Form)(action As Action(Of T))
         steps.Add(New KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form))(
                   Function(f) TypeOf f Is T, Sub(f) action(DirectCast(f, T))))
-    End Sub
-
-    Public Sub WhenShownAny(match As Func(Of Form, Boolean), action As Action(Of Form))
-        steps.Add(New KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form))(match, action))
     End Sub
 
     ''' <summary>
@@ -527,6 +553,13 @@ Friend Module EditorDriver
         Dim box = DirectCast(itemControl.GetType().GetField("edit_text_box", flags).GetValue(itemControl), TextBox)
         box.Text = text
         itemControl.GetType().GetMethod("LabelEditFinished", flags).Invoke(itemControl, {box, EventArgs.Empty})
+    End Sub
+
+    ''' <summary>
+    ''' Raises a left-button mouse event on a control, as a press, move or release there does.
+    ''' </summary>
+    Public Sub RaiseMouse(target As Control, onEvent As String, x As Integer, y As Integer)
+        GetType(Control).GetMethod(onEvent, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, {New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)})
     End Sub
 
     ''' <summary>
