@@ -202,7 +202,7 @@ Partial Public Class DatabaseResourcesForm
                     Else
                         ' Without a pending picture change, the copy takes the picture loaded for
                         ' the source under its original file key.
-                        edited.NewPicture = LoadFilePictureFromFile(selectedKey, keyFilePair.Key)
+                        edited.NewPicture = LoadFilePicture(selectedKey, keyFilePair.Key)
                     End If
                     ' Every copied file is flagged Created and given a picture, because the new
                     ' resource has no pictures of its own.
@@ -214,7 +214,7 @@ Partial Public Class DatabaseResourcesForm
                 Else
                     AddEditedFileResourceIfRequired(newKey, keyFilePair.Key)
                     Dim edited As FileEdit = editedResources(newKey).EditedFiles(keyFilePair.Key)
-                    edited.NewPicture = LoadFilePictureFromFile(selectedKey, keyFilePair.Key)
+                    edited.NewPicture = LoadFilePicture(selectedKey, keyFilePair.Key)
                     edited.PictureChanged = True
 
                     edited.Removed = False

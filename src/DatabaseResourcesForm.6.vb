@@ -256,7 +256,8 @@ Partial Public Class DatabaseResourcesForm
                     Return LoadFilePictureFromFile(editedResources(resourceKey).OriginalKey, editedResources(resourceKey).EditedFiles(fileKey).OriginalKey)
                 End If
             Else
-                Return LoadFilePictureFromFile(resourceKey, fileKey)
+                ' A renamed resource's pictures are still under its original key until saved.
+                Return LoadFilePictureFromFile(If(editedResources.ContainsKey(resourceKey), editedResources(resourceKey).OriginalKey, resourceKey), fileKey)
             End If
         Else
             Return Nothing

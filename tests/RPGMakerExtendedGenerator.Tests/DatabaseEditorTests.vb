@@ -293,12 +293,11 @@ Public Class DatabaseEditorTests
                     f.FilterNewCheckBox.Checked = False
                     SelectOnly(f.ResourcesListView, 0)
                     Pump()
-                    f.DuplicateResourceButton.PerformClick()
-                    CallPrivate(f, "ResourceEditTextBox_Leave", f.ResourceEditTextBox, EventArgs.Empty)
-                    SelectOnly(f.ResourcesListView, 0)
-                    Pump()
                     f.EditResourceKeyToolStripMenuItem.PerformClick()
                     f.ResourceEditTextBox.Text = "hair02"
+                    CallPrivate(f, "ResourceEditTextBox_Leave", f.ResourceEditTextBox, EventArgs.Empty)
+                    Pump()
+                    f.DuplicateResourceButton.PerformClick()
                     CallPrivate(f, "ResourceEditTextBox_Leave", f.ResourceEditTextBox, EventArgs.Empty)
                     f.ApplyButton.PerformClick()
                 End Sub)
