@@ -27,7 +27,7 @@ Partial Public Class DatabaseResourcesForm
 				'Gives warning if a file uses of a layer that hasn't at least one associated file
 				If String.IsNullOrEmpty(myFile.Value.Layer) Then warnings.Add(New RMXGEN_Warning("Orphan file", "File " & myFile.Key & " in resource " & myResource.Key & " has no associated layer, making it useless.", RMXGEN_Warning.Severity.Warn))
 				'Gives warning if resource has too many mask file per layer
-				If myFile.Value.IsMaskFile AndAlso database.Templates.ContainsKey(myFile.Value.Template) AndAlso database.Templates(myFile.Value.Template).Coloring = RMXGEN_Template.COLOR_MODE.Mask Then
+				If myFile.Value.IsMaskFile AndAlso database.Templates.ContainsKey(If(myFile.Value.Template, "")) AndAlso database.Templates(myFile.Value.Template).Coloring = RMXGEN_Template.COLOR_MODE.Mask Then
 					If Not maskCounts.ContainsKey(myFile.Value.Template) Then maskCounts.Add(myFile.Value.Template, New Dictionary(Of String, Integer))
 					If Not maskCounts(myFile.Value.Template).ContainsKey(myFile.Value.Layer) Then maskCounts(myFile.Value.Template).Add(myFile.Value.Layer, 0)
 					maskCounts(myFile.Value.Template)(myFile.Value.Layer) += 1

@@ -680,7 +680,7 @@ Partial Public Class DatabaseResourcesForm
         Dim isMaskColorField As Boolean = False
         If isResourceSelected And isFileSelected Then
             Dim selectedTemplate As String = SelectedFile().Template
-            If Program.database.Templates.ContainsKey(selectedTemplate) Then
+            If Program.database.Templates.ContainsKey(If(selectedTemplate, "")) Then
                 Dim coloringMode As RMXGEN_Template.COLOR_MODE = Program.database.Templates.Item(selectedTemplate).Coloring
                 isMaskNumberField = (coloringMode = RMXGEN_Template.COLOR_MODE.Files)
                 isMaskColorField = (coloringMode = RMXGEN_Template.COLOR_MODE.Mask)

@@ -24,11 +24,11 @@ Partial Public Class DatabaseResourcesForm
         ' Icon files are never listed. Rows sort by template, then layer, then by subfile number
         ' for templates colored by files, or by the mask flag otherwise, so a regular file (0)
         ' comes before its mask file (1).
-        For Each kvp As KeyValuePair(Of String, RMXGEN_ResourceFile) In myResources(resourceKey).Files.Where(Function(f) f.Value.Template <> "icon").OrderBy(Function(f) f.Value.Template).ThenBy(Function(f) f.Value.Layer).ThenBy(Function(f) If(Program.database.Templates(f.Value.Template).Coloring = RMXGEN_Template.COLOR_MODE.Files, f.Value.FileNumber, If(f.Value.IsMaskFile, 1, 0))).ToList()
+        For Each kvp As KeyValuePair(Of String, RMXGEN_ResourceFile) In myResources(resourceKey).Files.Where(Function(f) f.Value.Template <> "icon").OrderBy(Function(f) f.Value.Template).ThenBy(Function(f) f.Value.Layer).ThenBy(Function(f) If(Program.database.Templates.ContainsKey(If(f.Value.Template, "")) AndAlso Program.database.Templates(f.Value.Template).Coloring = RMXGEN_Template.COLOR_MODE.Files, f.Value.FileNumber, If(f.Value.IsMaskFile, 1, 0))).ToList()
 
             fileKeyList.Add(kvp.Key)
             Dim item As ListViewItem = FilesListView.Items.Add(kvp.Key)
-            If Program.database.Templates.ContainsKey(kvp.Value.Template) Then
+            If Program.database.Templates.ContainsKey(If(kvp.Value.Template, "")) Then
                 item.SubItems.Add(Program.database.Templates(kvp.Value.Template).Name)
             Else
                 item.SubItems.Add($"[Missing] {kvp.Value.Template}")
@@ -38,7 +38,7 @@ Partial Public Class DatabaseResourcesForm
             Else
                 item.SubItems.Add(kvp.Value.Layer)
             End If
-            If Program.database.Templates(kvp.Value.Template).Coloring = RMXGEN_Template.COLOR_MODE.Files Then
+            If Program.database.Templates.ContainsKey(If(kvp.Value.Template, "")) AndAlso Program.database.Templates(kvp.Value.Template).Coloring = RMXGEN_Template.COLOR_MODE.Files Then
                 item.SubItems.Add("Subfile")
                 item.SubItems.Add($"{kvp.Value.FileNumber}")
                 If String.IsNullOrEmpty(kvp.Value.MaskID) Then
@@ -129,7 +129,8 @@ Partial Public Class DatabaseResourcesForm
                 Dim final_width As Integer = picture.Width
                 Dim final_height As Integer = picture.Height
 
-                Dim template As RMXGEN_Template = Program.database.Templates(file.Template)
+                ' A file whose template was removed (key Nothing) is shown at its own size.
+                Dim template As RMXGEN_Template = If(Program.database.Templates.ContainsKey(If(file.Template, "")), Program.database.Templates(file.Template), New RMXGEN_Template("", "", picture.Width, picture.Height))
                 ' The canvas takes the larger size on each axis. For a 96x128 picture and a
                 ' 144x128 template the canvas is 144x128 and the picture starts at x = 24.
                 If picture.Width <> template.Dimension.X Or picture.Height <> template.Dimension.Y Then

@@ -167,6 +167,9 @@ Partial Public Class DatabaseTemplatesForm
             Program.database.OverwriteTemplateConfigurations(myTemplateConfigurations)
 
             DatabaseHandler.SaveDatabase(Program.database)
+            ' As after the resources editor, the character's elements are rebuilt on the new
+            ' templates, so none keeps a removed or renamed one.
+            CharacterHandler.ReloadCharacter()
             MainFormManager.Reinitialize()
         End If
         ' closingOk is set before Close because Close raises the closing events synchronously, and

@@ -212,17 +212,18 @@ Public Class RMXGEN_CharacterElement : Implements ICloneable
 
         For Each templateTiles In Me.TileOffsets
             'All templates
+            If Not newElementClone.TileOffsets.ContainsKey(templateTiles.Key) Then Continue For
             For Each tileXY In templateTiles.Value
                 ' The clone's tile dictionaries come from the constructor, which fills them from
-                ' Program.database.Templates. Every template key here must also exist there, or
-                ' the outer lookup throws KeyNotFoundException. Inner tile keys missing from the
-                ' clone are added by the indexer.
+                ' Program.database.Templates, so a template removed since is left out above. Inner
+                ' tile keys missing from the clone are added by the indexer.
                 newElementClone.TileOffsets(templateTiles.Key)(tileXY.Key) = New RMXGEN_XY(tileXY.Value.X, tileXY.Value.Y)
             Next
         Next
 
         For Each templateRotation In Me.TileRotation
             'All templates
+            If Not newElementClone.TileRotation.ContainsKey(templateRotation.Key) Then Continue For
             For Each tileAngle In templateRotation.Value
                 newElementClone.TileRotation(templateRotation.Key)(tileAngle.Key) = tileAngle.Value
             Next

@@ -412,6 +412,46 @@ Public Class DatabaseEditorTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub ARemovedTemplateLeavesTheCharacterAndItsResourcesEditable()
+        NewWorkingFolder()
+        WriteFullDatabase()
+        Dim main = StartMainForm()
+        Try
+            DressCharacterInRed()
+            WhenShown(Of DatabaseTemplatesForm)(
+                Sub(f)
+                    SelectOnly(f.TemplateListView, 1)
+                    Pump()
+                    f.RemoveTemplateButton.PerformClick()
+                    f.ApplyButton.PerformClick()
+                End Sub)
+            Run(Sub() main.TemplatesToolStripMenuItem.PerformClick())
+            WhenShown(Of DatabaseGradientsForm)(
+                Sub(f)
+                    SelectOnly(f.GradientListView, 1)
+                    f.RenameGradientButton.PerformClick()
+                    f.EditGradientLabelTextBox.Text = "Navy"
+                    CallPrivate(f, "EditGradientLabelTextBox_Leave", f.EditGradientLabelTextBox, EventArgs.Empty)
+                    f.ApplyButton.PerformClick()
+                End Sub)
+            Run(Sub() main.GradientsToolStripMenuItem.PerformClick())
+            Dim listedFiles As Integer
+            WhenShown(Of DatabaseResourcesForm)(
+                Sub(f)
+                    Pump()
+                    listedFiles = f.FilesListView.Items.Count
+                    f.ButtonCancel.PerformClick()
+                End Sub)
+            Run(Sub() main.ResourcesToolStripMenuItem.PerformClick())
+
+            Assert.Equal(4, listedFiles)
+            Assert.Null(LoadData(Of Dictionary(Of String, RMXGEN_Resource))("resource.json")("hair01").Files("w1").Template)
+        Finally
+            CloseMainForm(main)
+        End Try
+    End Sub
+
 End Class
 
 ''' <summary>
