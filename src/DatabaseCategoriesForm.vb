@@ -114,10 +114,11 @@ Public Class DatabaseCategoriesForm
     End Sub
 
     Private Sub CategoryListView_AfterLabelEdit(sender As Object, e As LabelEditEventArgs) Handles CategoryListView.AfterLabelEdit
-        ' Under Mono the large-icon label box keeps the line break of the Enter that ends the edit.
-        ' It is no part of the name, and without it an unchanged name is no new label.
+        ' Under Mono the large-icon label box keeps the line break of the Enter that ends the edit,
+        ' and Enter on the whole selected name leaves that line break alone. It is no part of the
+        ' name, and an unchanged name is no new label: the box's text is put back.
         Dim label As String = e.Label?.TrimEnd(ControlChars.Lf)
-        If label = editedCategoryKey Then label = Nothing
+        If label = editedCategoryKey OrElse e.Label = vbLf Then label = Nothing : e.CancelEdit = e.Label IsNot Nothing
         If label IsNot Nothing Then
             If Not myCategories.ContainsKey(label) Then
                 ProcessRenameCategory(editedCategoryKey, label)

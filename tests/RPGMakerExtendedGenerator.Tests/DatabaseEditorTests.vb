@@ -26,19 +26,22 @@ Public Class DatabaseEditorTests
                     FinishLabelEdit(f.CategoryListView, "Kid")
                     SelectOnly(f.CategoryListView, 1)
                     f.PartsListView.Items(1).Checked = True
+                    ' Enter on the selected suggested name leaves only the line break there.
+                    f.NewCategoryButton.PerformClick()
+                    FinishLabelEdit(f.CategoryListView, vbLf)
                     f.ApplyButton.PerformClick()
                 End Sub)
             Run(Sub() main.CategoriesToolStripMenuItem.PerformClick())
 
             Dim categories = LoadData(Of Dictionary(Of String, RMXGEN_Category))("category.json")
-            Assert.Equal({"Kid", "Man"}, categories.Keys.OrderBy(Function(k) k))
+            Assert.Equal({"Kid", "Man", "NewCategory"}, categories.Keys.OrderBy(Function(k) k))
             Assert.Equal({"body"}, categories("Kid").Parts)
             Assert.Equal({"Man"}, LoadData(Of Dictionary(Of String, RMXGEN_Resource))("resource.json")("hair01").Categories)
             Dim randomizer = LoadData(Of RMXGEN_Randomizer)("randomizer.json")
             Assert.Equal("Man", randomizer.PartCategories("hair"))
             Assert.Equal("", randomizer.PartCategories("body"))
             Dim filter = DirectCast(main.FilterPanel.Controls(0), CategoryPartFilterForm)
-            Assert.Equal({"Kid", "Man"}, filter.CategoriesListBox.Items.Cast(Of Object).Select(Function(i) i.ToString()).OrderBy(Function(k) k))
+            Assert.Equal({"Kid", "Man", "NewCategory"}, filter.CategoriesListBox.Items.Cast(Of Object).Select(Function(i) i.ToString()).OrderBy(Function(k) k))
         Finally
             CloseMainForm(main)
         End Try
