@@ -114,13 +114,18 @@ Public Class DatabaseCategoriesForm
     End Sub
 
     Private Sub CategoryListView_AfterLabelEdit(sender As Object, e As LabelEditEventArgs) Handles CategoryListView.AfterLabelEdit
-        If e.Label IsNot Nothing Then
-            If Not myCategories.ContainsKey(e.Label) Then
-                ProcessRenameCategory(editedCategoryKey, e.Label)
+        ' Under Mono the large-icon label box keeps the line break of the Enter that ends the edit,
+        ' and Enter on the whole selected name leaves that line break alone. It is no part of the
+        ' name, and an unchanged name is no new label: the box's text is put back.
+        Dim label As String = e.Label?.TrimEnd(ControlChars.Lf)
+        If label = editedCategoryKey OrElse e.Label = vbLf Then label = Nothing : e.CancelEdit = e.Label IsNot Nothing
+        If label IsNot Nothing Then
+            If Not myCategories.ContainsKey(label) Then
+                ProcessRenameCategory(editedCategoryKey, label)
                 UpdateWarnings()
             Else
                 e.CancelEdit = True
-                MessageBox.Show($"Category name {e.Label} is already in use.", "Cannot rename category", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show($"Category name {label} is already in use.", "Cannot rename category", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
         Else
 
@@ -426,7 +431,7 @@ Public Class DatabaseCategoriesForm
         Next
         ' A part that pointed at the removed category keeps its randomizer entry with "" as its
         ' category, the same value new parts receive.
-        For Each ck In myRandomizer.PartCategories.Keys
+        For Each ck In myRandomizer.PartCategories.Keys.ToList
             If myRandomizer.PartCategories(ck) = key Then
                 myRandomizer.PartCategories(ck) = ""
             End If
@@ -450,7 +455,7 @@ Public Class DatabaseCategoriesForm
                     rs.Categories.Add(newKey)
                 End If
             Next
-            For Each ck In myRandomizer.PartCategories.Keys
+            For Each ck In myRandomizer.PartCategories.Keys.ToList
                 If myRandomizer.PartCategories(ck) = oldKey Then
                     myRandomizer.PartCategories(ck) = newKey
                 End If

@@ -178,6 +178,11 @@ Partial Public Class DatabaseResourcesForm
 
         Dim newKey As String = GetAvailableResourceKey()
         Dim newResource As RMXGEN_Resource = myResources(selectedKey).Clone()
+        ' The copy and its files are named after the new key, whose folder gets their pictures.
+        newResource.Name = newKey
+        For Each copiedFile In newResource.Files.Values
+            copiedFile.Name = newKey
+        Next
         myResources.TryAdd(newKey, newResource)
 
         newResourceKeyList.Add(newKey)
@@ -197,7 +202,7 @@ Partial Public Class DatabaseResourcesForm
                     Else
                         ' Without a pending picture change, the copy takes the picture loaded for
                         ' the source under its original file key.
-                        edited.NewPicture = LoadFilePictureFromFile(selectedKey, keyFilePair.Key)
+                        edited.NewPicture = LoadFilePicture(selectedKey, keyFilePair.Key)
                     End If
                     ' Every copied file is flagged Created and given a picture, because the new
                     ' resource has no pictures of its own.
@@ -209,7 +214,7 @@ Partial Public Class DatabaseResourcesForm
                 Else
                     AddEditedFileResourceIfRequired(newKey, keyFilePair.Key)
                     Dim edited As FileEdit = editedResources(newKey).EditedFiles(keyFilePair.Key)
-                    edited.NewPicture = LoadFilePictureFromFile(selectedKey, keyFilePair.Key)
+                    edited.NewPicture = LoadFilePicture(selectedKey, keyFilePair.Key)
                     edited.PictureChanged = True
 
                     edited.Removed = False
@@ -248,8 +253,9 @@ Partial Public Class DatabaseResourcesForm
         Else
             edit.NewIcon = myResources(selectedKey).ResourceIcon()
         End If
-        ' IconChanged is set in every branch, so the duplicate always carries its own icon edit.
-        edit.IconChanged = True
+        ' Only a pending icon edit of the source has an icon file name to write; an icon file of
+        ' the source is copied with the other files.
+        edit.IconChanged = edit.IconFileName IsNot Nothing
         editedResources(newKey) = edit
 
         completeResourceKeyListNeedsRefresh = True
@@ -674,7 +680,7 @@ Partial Public Class DatabaseResourcesForm
         Dim isMaskColorField As Boolean = False
         If isResourceSelected And isFileSelected Then
             Dim selectedTemplate As String = SelectedFile().Template
-            If Program.database.Templates.ContainsKey(selectedTemplate) Then
+            If Program.database.Templates.ContainsKey(If(selectedTemplate, "")) Then
                 Dim coloringMode As RMXGEN_Template.COLOR_MODE = Program.database.Templates.Item(selectedTemplate).Coloring
                 isMaskNumberField = (coloringMode = RMXGEN_Template.COLOR_MODE.Files)
                 isMaskColorField = (coloringMode = RMXGEN_Template.COLOR_MODE.Mask)
