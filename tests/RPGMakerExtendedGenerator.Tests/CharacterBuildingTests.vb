@@ -19,17 +19,6 @@ Public Class CharacterBuildingTests
         Return StartMainForm()
     End Function
 
-    ''' <summary>
-    ''' Lets the icon tasks and the panels' timers finish.
-    ''' </summary>
-    Private Shared Sub Pump(Optional milliseconds As Integer = 300)
-        Dim until = Date.Now.AddMilliseconds(milliseconds)
-        While Date.Now < until
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        End While
-    End Sub
-
     Private Shared Function PreviewPixel(p As Point) As Color
         Dim image = DirectCast(MainFormManager.PreviewForm.PreviewPictureBox.Image, Bitmap)
         Return image.GetPixel(p.X, p.Y)
@@ -47,49 +36,13 @@ Public Class CharacterBuildingTests
     End Sub
 
     ''' <summary>
-    ''' Answers the next modal dialog that matches: a Windows Forms timer waits for it to be shown
-    ''' and then runs the answer on it. A dialog that never matches is closed after five seconds,
-    ''' so no test can block on it.
-    ''' </summary>
-    Private Shared Sub Answer(isIt As Func(Of Form, Boolean), act As Action(Of Form))
-        Dim ticks = 0
-        Dim t As New Timer With {.Interval = 50}
-        AddHandler t.Tick, Sub()
-                               ticks += 1
-                               Dim f = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Visible AndAlso x.Modal AndAlso isIt(x))
-                               If f Is Nothing AndAlso ticks > 100 Then f = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Visible AndAlso x.Modal)
-                               If f Is Nothing Then Return
-                               t.Stop()
-                               t.Dispose()
-                               If ticks > 100 Then f.Close() Else act(f)
-                           End Sub
-        t.Start()
-    End Sub
-
-    Private Shared Sub AnswerMessageBox(button As String)
-        Answer(Function(f) f.GetType().Name = "MessageBoxForm",
-               Sub(f) f.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = button).PerformClick())
-    End Sub
-
-    ''' <summary>
-    ''' Types the path into Mono's open or save file dialog and confirms it.
-    ''' </summary>
-    Private Shared Sub AnswerFileDialog(filePath As String)
-        Answer(Function(f) f.GetType().Name = "DialogForm",
-               Sub(f)
-                   f.Controls.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = filePath
-                   f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Save" OrElse b.Text = "Open").PerformClick()
-               End Sub)
-    End Sub
-
-    ''' <summary>
     ''' Presses and releases one of the offset or rotation buttons, whose handlers act on mouse
     ''' up rather than on click.
     ''' </summary>
     Private Shared Sub PressAndRelease(button As Button)
         Dim args As New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)
         For Each handler In {"OffsetRotationButton_MouseDown", "OffsetRotationButton_MouseUp"}
-            GetType(CharacterForm).GetMethod(handler, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(MainFormManager.CharacterForm, {button, args})
+            CallPrivate(MainFormManager.CharacterForm, handler, button, args)
         Next
     End Sub
 
@@ -140,12 +93,12 @@ Public Class CharacterBuildingTests
         Dim form = StartOnSample()
         Try
             Dim opened As Form = Nothing
-            Answer(Function(f) TypeOf f Is DatabaseGradientsForm, Sub(f)
-                                                                      opened = f
-                                                                      f.Close()
-                                                                  End Sub)
+            WhenShown(Of DatabaseGradientsForm)(Sub(f)
+                                                    opened = f
+                                                    f.Close()
+                                                End Sub)
 
-            MainFormManager.ColorForm.CreateNewGradientsToolStripMenuItem.PerformClick()
+            Run(Sub() MainFormManager.ColorForm.CreateNewGradientsToolStripMenuItem.PerformClick())
 
             Assert.IsType(Of DatabaseGradientsForm)(opened)
         Finally
@@ -196,9 +149,8 @@ Public Class CharacterBuildingTests
             Pump()
             AddSelectedResource()
             Dim characterForm = MainFormManager.CharacterForm
-            Dim click = GetType(PreviewForm).GetMethod("PreviewPictureBox_MouseClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
             MainFormManager.PreviewForm.TileEditionCheckBox.Checked = True
-            click.Invoke(MainFormManager.PreviewForm, {MainFormManager.PreviewForm.PreviewPictureBox, New MouseEventArgs(MouseButtons.Left, 1, 36, 10, 0)})
+            CallPrivate(MainFormManager.PreviewForm, "PreviewPictureBox_MouseClick", MainFormManager.PreviewForm.PreviewPictureBox, New MouseEventArgs(MouseButtons.Left, 1, 36, 10, 0))
 
             For turn = 1 To 18
                 PressAndRelease(characterForm.RotationRightButton)
@@ -270,13 +222,13 @@ Public Class CharacterBuildingTests
             rules.SetProbabilityTo0ToolStripMenuItem.PerformClick()
             Dim rulesPath = Path.GetFullPath("rules.rxgr3")
 
-            AnswerFileDialog(rulesPath)
-            rules.SaveRulesButton.PerformClick()
-            AnswerMessageBox("Yes")
-            rules.ResetRulesButton.PerformClick()
+            WhenFileDialog(rulesPath)
+            Run(Sub() rules.SaveRulesButton.PerformClick())
+            MessageAnswer = DialogResult.Yes
+            Run(Sub() rules.ResetRulesButton.PerformClick())
             Assert.Equal("100 %", rules.PartsListView.Items(0).SubItems(1).Text)
-            AnswerFileDialog(rulesPath)
-            rules.LoadRulesButton.PerformClick()
+            WhenFileDialog(rulesPath)
+            Run(Sub() rules.LoadRulesButton.PerformClick())
 
             Assert.Equal("0 %", rules.PartsListView.Items(0).SubItems(1).Text)
             rules.ApplyButton.PerformClick()
@@ -302,8 +254,8 @@ Public Class CharacterBuildingTests
 
             export.TemplateConfigurationComboBox.SelectedIndex = 1
             Dim picturePath = Path.GetFullPath("faces.png")
-            AnswerFileDialog(picturePath)
-            export.SavePictureButton.PerformClick()
+            WhenFileDialog(picturePath)
+            Run(Sub() export.SavePictureButton.PerformClick())
 
             Using sheet As New Bitmap(picturePath)
                 Assert.Equal(New Size(4 * 32, 2 * 32), sheet.Size)
@@ -327,7 +279,7 @@ Public Class CharacterBuildingTests
 
             Assert.Empty(CharacterHandler.CurrentCharacter().Elements)
             Assert.Equal(0, MainFormManager.CharacterForm.ElementsListView.Items.Count)
-            Assert.Equal("RPG Maker Extended Generator - New character", form.Text.TrimEnd(ChrW(0), " "c))
+            Assert.Equal("RPG Maker Extended Generator - New character", Title(form))
         Finally
             CloseMainForm(form)
         End Try

@@ -458,128 +458,9 @@ Public Class DatabaseEditorTests
 End Class
 
 ''' <summary>
-''' Runs a job that opens modal forms (an editor from the menu, and the dialogs it opens in turn)
-''' without any of them blocking: a timer hands each newly shown form to the next registered step,
-''' answers every message box (recording its text) and fails the job after 30 seconds.
+''' Drives the editors' own list views and picture boxes as a user does.
 ''' </summary>
 Friend Module EditorDriver
-
-    Public ReadOnly Messages As New List(Of String)
-    Public MessageAnswer As DialogResult = DialogResult.Yes
-
-    Private ReadOnly steps As New List(Of KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form)))
-    Private ReadOnly taken As New HashSet(Of Form)
-    Private ReadOnly closing As New HashSet(Of Form)
-    Private failure As Exception
-    Private deadline As Date
-
-    ''' <summary>
-    ''' The next form of type T that is shown is handed to action.
-    ''' </summary>
-    Public Sub WhenShown(Of T As Form)(action As Action(Of T))
-        steps.Add(New KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form))(
-                  Function(f) TypeOf f Is T, Sub(f) action(DirectCast(f, T))))
-    End Sub
-
-    ''' <summary>
-    ''' The next file dialog that is shown is answered with filePath.
-    ''' </summary>
-    Public Sub WhenFileDialog(filePath As String)
-        steps.Add(New KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form))(
-                  Function(f) f.GetType().Name = "DialogForm",
-                  Sub(f)
-                      f.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = filePath
-                      f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Save" OrElse b.Text = "Open").PerformClick()
-                  End Sub))
-    End Sub
-
-    ''' <summary>
-    ''' Runs job, which opens a modal form, and rethrows the first failure of the steps or of the
-    ''' program's handlers meanwhile.
-    ''' </summary>
-    Public Sub Run(job As Action)
-        Messages.Clear()
-        taken.Clear()
-        closing.Clear()
-        failure = Nothing
-        deadline = Date.Now.AddSeconds(30)
-        Dim onThreadException As Threading.ThreadExceptionEventHandler = Sub(s, e) Fail(e.Exception)
-        AddHandler Application.ThreadException, onThreadException
-        Using timer As New Timer With {.Interval = 25}
-            AddHandler timer.Tick, AddressOf Tick
-            timer.Start()
-            Try
-                job()
-            Catch ex As Exception
-                Fail(ex)
-            Finally
-                timer.Stop()
-                RemoveHandler Application.ThreadException, onThreadException
-                MessageAnswer = DialogResult.Yes
-            End Try
-        End Using
-        Dim unused = steps.Count
-        steps.Clear()
-        If failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(failure).Throw()
-        Assert.True(unused = 0, $"{unused} expected form(s) never shown.")
-    End Sub
-
-    Private Sub Fail(ex As Exception)
-        If failure Is Nothing Then failure = ex
-    End Sub
-
-    Private Sub Tick(sender As Object, e As EventArgs)
-        Dim shown = Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible AndAlso f.TopLevel).ToList()
-        For Each box In shown.Where(Function(f) f.GetType().Name = "MessageBoxForm" AndAlso taken.Add(f))
-            Messages.Add(CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box)))
-            box.DialogResult = MessageAnswer
-        Next
-        If failure Is Nothing AndAlso Date.Now > deadline Then Fail(New TimeoutException("The forms were not done with in time."))
-        If failure IsNot Nothing Then
-            ' Unwinds: every window but the main one is closed, its changes discarded.
-            For Each f In shown.Where(Function(x) TypeOf x IsNot MainForm AndAlso closing.Add(x))
-                Defer(AddressOf f.Close)
-            Next
-            Return
-        End If
-        If steps.Count = 0 Then Return
-        Dim target = shown.LastOrDefault(Function(f) Not taken.Contains(f) AndAlso steps(0).Key(f))
-        If target Is Nothing Then Return
-        taken.Add(target)
-        Dim action = steps(0).Value
-        steps.RemoveAt(0)
-        Defer(Sub()
-                  Try
-                      action(target)
-                  Catch ex As Exception
-                      Fail(ex)
-                  End Try
-              End Sub)
-    End Sub
-
-    ''' <summary>
-    ''' Runs action from a timer of its own: under Mono a timer's Tick is not entered again while it
-    ''' runs, so a dialog that action opens must not hold the watching timer.
-    ''' </summary>
-    Private Sub Defer(action As Action)
-        Dim once As New Timer With {.Interval = 1}
-        AddHandler once.Tick, Sub()
-                                  once.Stop()
-                                  action()
-                              End Sub
-        once.Start()
-    End Sub
-
-    ''' <summary>
-    ''' Lets the forms' own timers and queued events run for a while.
-    ''' </summary>
-    Public Sub Pump(Optional milliseconds As Integer = 300)
-        Dim until = Date.Now.AddMilliseconds(milliseconds)
-        While Date.Now < until
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        End While
-    End Sub
 
     Public Sub SelectOnly(list As ListView, index As Integer)
         list.SelectedItems.Clear()
@@ -590,11 +471,10 @@ Friend Module EditorDriver
     ''' Ends the label edit that a BeginEdit opened on list, as if text was typed and Enter pressed.
     ''' </summary>
     Public Sub FinishLabelEdit(list As ListView, text As String)
-        Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
-        Dim itemControl = GetType(ListView).GetField("item_control", flags).GetValue(list)
-        Dim box = DirectCast(itemControl.GetType().GetField("edit_text_box", flags).GetValue(itemControl), TextBox)
+        Dim itemControl = GetType(ListView).GetField("item_control", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(list)
+        Dim box = Field(Of TextBox)(itemControl, "edit_text_box")
         box.Text = text
-        itemControl.GetType().GetMethod("LabelEditFinished", flags).Invoke(itemControl, {box, EventArgs.Empty})
+        CallPrivate(itemControl, "LabelEditFinished", box, EventArgs.Empty)
     End Sub
 
     ''' <summary>
@@ -603,12 +483,5 @@ Friend Module EditorDriver
     Public Sub RaiseMouse(target As Control, onEvent As String, x As Integer, y As Integer)
         GetType(Control).GetMethod(onEvent, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, {New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)})
     End Sub
-
-    ''' <summary>
-    ''' Calls a private method (an event handler or the job a dialog leads to) of a form.
-    ''' </summary>
-    Public Function CallPrivate(target As Object, name As String, ParamArray args() As Object) As Object
-        Return target.GetType().GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, args)
-    End Function
 
 End Module

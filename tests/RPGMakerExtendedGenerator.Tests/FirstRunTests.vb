@@ -169,13 +169,6 @@ Public Class FirstRunTests
         End Try
     End Function
 
-    Private Shared Sub Pump()
-        For i = 1 To 20
-            Application.DoEvents()
-            Threading.Thread.Sleep(5)
-        Next
-    End Sub
-
     ''' <summary>Gradient n of the drawn gradient pictures, at index x.</summary>
     Private Shared Function GradientColour(n As Integer, x As Integer) As Color
         Return Color.FromArgb(255, x, (n * 3) Mod 256, 255 - x)

@@ -1,6 +1,6 @@
 ''' <summary>
 ''' The import tests' own world: a small database with its pictures, the files that the tests write
-''' for each reader, and a timer that answers the dialogs an import opens.
+''' for each reader, and the answers to the dialogs an import opens.
 ''' </summary>
 Public Module ImportWorld
 
@@ -97,32 +97,6 @@ Public Module ImportWorld
     End Sub
 
     ''' <summary>
-    ''' Runs the action while a timer hands every other top-level form that opens (dialogs, message
-    ''' boxes) to answer, which must close it or click one of its buttons.
-    ''' </summary>
-    Public Sub Answering(answer As Action(Of Form), action As Action)
-        Dim timer As New Timer With {.Interval = 50}
-        AddHandler timer.Tick, Sub()
-                                   Dim forms As List(Of Form)
-                                   Try
-                                       forms = Application.OpenForms.Cast(Of Form).ToList()
-                                   Catch ex As InvalidOperationException
-                                       Return ' a form opened on the reader's thread meanwhile: next tick
-                                   End Try
-                                   For Each f In forms
-                                       If f.TopLevel AndAlso f.Visible AndAlso Not TypeOf f Is MainForm Then answer(f)
-                                   Next
-                               End Sub
-        timer.Start()
-        Try
-            action()
-        Finally
-            timer.Stop()
-            timer.Dispose()
-        End Try
-    End Sub
-
-    ''' <summary>
     ''' Runs the import, closing each OpenWarning and message box it opens; returns their texts.
     ''' </summary>
     Public Function ImportShowing(action As Action, Optional choice As String = Nothing) As List(Of String)
@@ -178,10 +152,6 @@ Public Module ImportWorld
         Return messages
     End Function
 
-    Public Function Field(Of T)(target As Object, name As String) As T
-        Return DirectCast(target.GetType().GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(target), T)
-    End Function
-
 End Module
 
 Public Class ImportTests
@@ -205,7 +175,7 @@ Public Class ImportTests
             Assert.Contains("no guarantee of proper reconstruction", shown(0))
             Assert.Contains("Category Elf is unknown. Data skipped.", shown(0))
             Assert.True(form.Enabled)
-            Assert.EndsWith("*", form.Text.TrimEnd(ChrW(0), " "c))
+            Assert.EndsWith("*", Title(form))
         Finally
             CloseMainForm(form)
         End Try
@@ -324,8 +294,7 @@ Public Class ImportTests
                                     Assert.Equal({"Red", "-- Unset --", "New mask color"}, red.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text))
                                     red.Selected = True
                                     Dim cell = red.SubItems(1).Bounds
-                                    panel.GetType().GetMethod("MaskColorListView_MouseDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
-                                        Invoke(panel, {panel.MaskColorListView, New MouseEventArgs(MouseButtons.Left, 2, cell.X + 2, cell.Y + 2, 0)})
+                                    CallPrivate(panel, "MaskColorListView_MouseDoubleClick", panel.MaskColorListView, New MouseEventArgs(MouseButtons.Left, 2, cell.X + 2, cell.Y + 2, 0))
                                     Assert.True(panel.MaskColorEditIndexComboBox.Visible)
                                     Assert.Equal({"-- Unset --", "Head - Index 2"}, panel.MaskColorEditIndexComboBox.Items.Cast(Of String))
                                     panel.MaskColorEditIndexComboBox.SelectedIndex = 1

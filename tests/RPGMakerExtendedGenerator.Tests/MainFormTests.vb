@@ -11,7 +11,7 @@ Public Class MainFormTests
             Assert.IsType(Of ElementsForm)(form.ElementsPanel.Controls(0))
             Assert.IsType(Of CharacterForm)(form.CharacterPanel.Controls(0))
             Assert.IsType(Of ColorForm)(form.ColorPanel.Controls(0))
-            Assert.Equal("RPG Maker Extended Generator - New character", form.Text.TrimEnd(ChrW(0), " "c))
+            Assert.Equal("RPG Maker Extended Generator - New character", Title(form))
             Assert.NotNull(CharacterHandler.CurrentCharacter())
         Finally
             CloseMainForm(form)

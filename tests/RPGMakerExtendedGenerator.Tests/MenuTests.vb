@@ -22,13 +22,6 @@ Public Class MenuTests
     End Sub
 
     ''' <summary>
-    ''' Calls a private member of a form, e.g. a handler or what a menu item does after its dialog.
-    ''' </summary>
-    Private Shared Function CallPrivate(target As Object, name As String, ParamArray args() As Object) As Object
-        Return target.GetType().GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, args)
-    End Function
-
-    ''' <summary>
     ''' Saves as the Save as items do once the dialog returned savePath.
     ''' </summary>
     Private Shared Function SaveAs(form As MainForm, savePath As String) As Boolean
@@ -40,21 +33,13 @@ Public Class MenuTests
     ''' is answer, and records the boxes' captions in seen.
     ''' </summary>
     Private Shared Function AnswerMessageBoxes(answer As String, seen As List(Of String)) As Timer
-        Dim timer As New Timer With {.Interval = 50}
-        AddHandler timer.Tick,
-            Sub()
-                For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name.Contains("MessageBox")).ToList()
-                    seen.Add(box.Text)
-                    Dim button = box.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = answer)
-                    If button IsNot Nothing Then button.PerformClick() Else box.Close()
-                Next
-            End Sub
-        timer.Start()
-        Return timer
-    End Function
-
-    Private Shared Function Title(form As MainForm) As String
-        Return form.Text.TrimEnd(ChrW(0), " "c)
+        Return StartAnswering(
+            Sub(box)
+                If Not box.GetType().Name.Contains("MessageBox") Then Return
+                seen.Add(box.Text)
+                Dim button = box.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = answer)
+                If button IsNot Nothing Then button.PerformClick() Else box.Close()
+            End Sub)
     End Function
 
     <Fact>
@@ -250,15 +235,12 @@ Public Class MenuTests
     Public Sub EditorAndHelpItemsOpenTheirWindows()
         Dim form = StartOnSample()
         Dim opened As New List(Of String)
-        Dim timer As New Timer With {.Interval = 50}
-        AddHandler timer.Tick,
-            Sub()
-                For Each dialog In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList()
-                    opened.Add(dialog.GetType().Name)
-                    dialog.Close()
-                Next
-            End Sub
-        timer.Start()
+        Dim timer = StartAnswering(
+            Sub(dialog)
+                If Not dialog.Modal Then Return
+                opened.Add(dialog.GetType().Name)
+                dialog.Close()
+            End Sub)
         Try
             For Each item In {form.RandomizationRulesToolStripMenuItem, form.CategoriesToolStripMenuItem, form.ResourcesToolStripMenuItem,
                               form.TemplatesToolStripMenuItem, form.GradientsToolStripMenuItem, form.MaskColorsToolStripMenuItem,
