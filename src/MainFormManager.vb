@@ -338,6 +338,20 @@ Public Module MainFormManager
 
     End Sub
 
+    ''' <summary>
+    ''' Called after a reader ran: when it replaced previousCharacter, the previous character and
+    ''' its preview are disposed and True is returned. A reader that refused the file or was
+    ''' cancelled leaves the current character, which is kept as it was.
+    ''' </summary>
+    Private Function DisposeIfReplaced(previousCharacter As RMXGEN_Character) As Boolean
+        If CharacterHandler.CurrentCharacter Is previousCharacter Then Return False
+        If previousCharacter IsNot Nothing Then
+            previousCharacter.Dispose()
+            characterPreview.Dispose()
+        End If
+        Return True
+    End Function
+
     Public Sub ImportCharacterRXGC1(filePath As String)
 
         Logger.Info($"Opening character/set {filePath}")
@@ -356,11 +370,7 @@ Public Module MainFormManager
 
         'Import of character and/or set
         Dim warnings As List(Of String) = OldCharacterHandlerV01.OpenCharacterRXGC1(filePath)
-        If CharacterHandler.CurrentCharacter IsNot previousCharacter Then
-            If previousCharacter IsNot Nothing Then
-                previousCharacter.Dispose()
-                characterPreview.Dispose()
-            End If
+        If DisposeIfReplaced(previousCharacter) Then
             ' A character imported from another format counts as modified, so the title shows '*'
             ' until it is saved.
             CharacterModified = True
@@ -391,11 +401,7 @@ Public Module MainFormManager
 
         'Import of character and/or set
         Dim warnings As List(Of String) = OldCharacterHandlerV05.OpenCharacterRXGC2(filePath)
-        If CharacterHandler.CurrentCharacter IsNot previousCharacter Then
-            If previousCharacter IsNot Nothing Then
-                previousCharacter.Dispose()
-                characterPreview.Dispose()
-            End If
+        If DisposeIfReplaced(previousCharacter) Then
             CharacterModified = True
         End If
 
@@ -424,11 +430,7 @@ Public Module MainFormManager
 
         'Import of character and/or set
         Dim warnings As List(Of String) = RMMVCharacterHandler.OpenCharacterRMMV(filePath)
-        If CharacterHandler.CurrentCharacter IsNot previousCharacter Then
-            If previousCharacter IsNot Nothing Then
-                previousCharacter.Dispose()
-                characterPreview.Dispose()
-            End If
+        If DisposeIfReplaced(previousCharacter) Then
             CharacterModified = True
         End If
 
@@ -457,11 +459,7 @@ Public Module MainFormManager
 
         'Import of character and/or set
         Dim warnings As List(Of String) = RMMZCharacterHandler.OpenCharacterRMMZ(filePath)
-        If CharacterHandler.CurrentCharacter IsNot previousCharacter Then
-            If previousCharacter IsNot Nothing Then
-                previousCharacter.Dispose()
-                characterPreview.Dispose()
-            End If
+        If DisposeIfReplaced(previousCharacter) Then
             CharacterModified = True
         End If
 
@@ -486,18 +484,13 @@ Public Module MainFormManager
         SelectedCharacterElementIndex = -1
         CharacterForm.SelectedElement = Nothing
 
-        Dim oldCharacter = CharacterHandler.CurrentCharacter()
-        Dim oldPreview = characterPreview
+        'Keeping current character: it is disposed only once the file replaced it
+        Dim previousCharacter As RMXGEN_Character = CharacterHandler.CurrentCharacter
 
         'OpenRXGC3 of character and/or set
         Dim warnings As List(Of String) = CharacterHandler.OpenCharacterRXGC3(filePath)
         ' A file that can't be read leaves the current character as it was.
-        If CharacterHandler.CurrentCharacter() IsNot oldCharacter Then
-            'Disposing former character
-            If oldCharacter IsNot Nothing Then
-                oldCharacter.Dispose()
-                oldPreview.Dispose()
-            End If
+        If DisposeIfReplaced(previousCharacter) Then
             ' A character opened from its own format starts unmodified and is added to the recent
             ' files. The imports from other formats are not added.
             CharacterModified = False
