@@ -65,14 +65,8 @@ Public Class DatabaseEditorTests
             DressCharacterInRed()
             WhenShown(Of DatabaseGradientsForm)(
                 Sub(f)
-                    SelectOnly(f.GradientListView, 0)
-                    f.RenameGradientButton.PerformClick()
-                    f.EditGradientLabelTextBox.Text = "Crimson"
-                    CallPrivate(f, "EditGradientLabelTextBox_Leave", f.EditGradientLabelTextBox, EventArgs.Empty)
-                    SelectOnly(f.GradientListView, 1)
-                    f.RenameGradientButton.PerformClick()
-                    f.EditGradientLabelTextBox.Text = "Red"
-                    CallPrivate(f, "EditGradientLabelTextBox_Leave", f.EditGradientLabelTextBox, EventArgs.Empty)
+                    RenameGradient(f, 0, "Crimson")
+                    RenameGradient(f, 1, "Red")
                     f.ApplyButton.PerformClick()
                 End Sub)
             Run(Sub() main.GradientsToolStripMenuItem.PerformClick())
@@ -432,10 +426,7 @@ Public Class DatabaseEditorTests
             Run(Sub() main.TemplatesToolStripMenuItem.PerformClick())
             WhenShown(Of DatabaseGradientsForm)(
                 Sub(f)
-                    SelectOnly(f.GradientListView, 1)
-                    f.RenameGradientButton.PerformClick()
-                    f.EditGradientLabelTextBox.Text = "Navy"
-                    CallPrivate(f, "EditGradientLabelTextBox_Leave", f.EditGradientLabelTextBox, EventArgs.Empty)
+                    RenameGradient(f, 1, "Navy")
                     f.ApplyButton.PerformClick()
                 End Sub)
             Run(Sub() main.GradientsToolStripMenuItem.PerformClick())
@@ -461,6 +452,16 @@ End Class
 ''' Drives the editors' own list views and picture boxes as a user does.
 ''' </summary>
 Friend Module EditorDriver
+
+    ''' <summary>
+    ''' Renames the gradient at index as the user does: Rename, type the name, leave the box.
+    ''' </summary>
+    Public Sub RenameGradient(f As DatabaseGradientsForm, index As Integer, name As String)
+        SelectOnly(f.GradientListView, index)
+        f.RenameGradientButton.PerformClick()
+        f.EditGradientLabelTextBox.Text = name
+        CallPrivate(f, "EditGradientLabelTextBox_Leave", f.EditGradientLabelTextBox, EventArgs.Empty)
+    End Sub
 
     Public Sub SelectOnly(list As ListView, index As Integer)
         list.SelectedItems.Clear()

@@ -15,8 +15,19 @@ Public Module TestWorld
         Dim folder = Path.Combine(Path.GetTempPath(), "rxg-tests", Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(folder)
         Directory.SetCurrentDirectory(folder)
+        ForgetFileDialogFolder()
         Return folder
     End Function
+
+    ''' <summary>
+    ''' Mono's file dialogs reopen in the folder kept in ~/.mono/mwf_config. A virtual folder kept
+    ''' there (Desktop://) makes them refuse a typed full path, so it is dropped before the tests'
+    ''' dialogs open and they start in the current folder.
+    ''' </summary>
+    Private Sub ForgetFileDialogFolder()
+        Dim config = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), ".mono", "mwf_config")
+        If File.Exists(config) Then File.WriteAllLines(config, File.ReadAllLines(config).Where(Function(line) Not line.Contains("""LastFolder""")))
+    End Sub
 
     ''' <summary>
     ''' Writes a complete empty database into data/ of the current folder.
