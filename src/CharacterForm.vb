@@ -55,6 +55,7 @@ Public Class CharacterForm
         SelectedElement = Nothing
         MainFormManager.SelectedCharacterElementIndex = -1
         UpdateElementActionsState(False)
+        RefreshOffsetDisplay()
         ElementsListView.BeginUpdate()
         ElementsListView.Items.Clear()
         ElementsImageList.Images.Clear()

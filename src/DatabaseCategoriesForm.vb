@@ -509,8 +509,10 @@ Public Class DatabaseCategoriesForm
     Private Sub ProcessRenamePart(oldKey As String, newKey As String)
         If oldKey <> newKey Then
             Dim details As String = myParts.Details(oldKey)
-            myParts.AddPart(newKey, details)
-            myParts.DeletePart(oldKey)
+            myParts.Details.Remove(oldKey)
+            myParts.Details.Add(newKey, details)
+            ' Replaced in place so that the part keeps its position in the order.
+            myParts.Order(myParts.Order.IndexOf(oldKey)) = newKey
             partKeyList(partKeyList.IndexOf(oldKey)) = newKey
             For Each cat In myCategories.Values
                 If cat.Parts.Contains(oldKey) Then

@@ -879,7 +879,12 @@ Public Class DatabaseGradientsForm
         Dim gradientKey As String = SelectedGradientKey()
         Dim gradient As RMXGEN_Gradient = GetGradient()
         If gradientKey IsNot Nothing And gradient IsNot Nothing Then
-            myGradients(gradientKey) = DirectCast(gradient.Clone(), RMXGEN_Gradient)
+            ' The working copy dates from the row's selection, so the name and category edited
+            ' since then are kept from myGradients.
+            Dim stored As RMXGEN_Gradient = DirectCast(gradient.Clone(), RMXGEN_Gradient)
+            stored.Name = myGradients(gradientKey).Name
+            stored.Category = myGradients(gradientKey).Category
+            myGradients(gradientKey) = stored
 
             ' We destroy No Border and Thin Border gradients, as they need to be redone
             If Program.database.GeneratedBorderlessGradientIcons16.ContainsKey(gradientKey) Then

@@ -102,6 +102,8 @@ Class ResourceHandler
                 End If
             End If
 
+            ' A skipped file leaves resourceName empty and is not copied.
+            If resourceName = "" Then Exit Sub
             ' Combine path for new destination & make the directory if it doesn't exist
             Dim fileName As String = Path.GetFileName(filePath)
             Dim targetResourcePath As String = Path.Combine(destinationPath, resourceName)

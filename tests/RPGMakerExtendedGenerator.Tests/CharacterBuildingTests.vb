@@ -269,7 +269,7 @@ Public Class CharacterBuildingTests
     End Sub
 
     <Fact>
-    Public Sub SecondNewCharacterStartsEmpty()
+    Public Sub SecondNewCharacterStartsEmptyWithoutOffsetArrows()
         Dim form = StartOnSample()
         Try
             Pump()
@@ -279,6 +279,8 @@ Public Class CharacterBuildingTests
 
             Assert.Empty(CharacterHandler.CurrentCharacter().Elements)
             Assert.Equal(0, MainFormManager.CharacterForm.ElementsListView.Items.Count)
+            Assert.False(MainFormManager.CharacterForm.OffsetRightButton.Enabled)
+            Assert.False(MainFormManager.CharacterForm.OffsetLabel.Visible)
             Assert.Equal("RPG Maker Extended Generator - New character", Title(form))
         Finally
             CloseMainForm(form)

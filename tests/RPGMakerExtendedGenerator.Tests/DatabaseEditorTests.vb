@@ -47,6 +47,58 @@ Public Class DatabaseEditorTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub RenamedPartKeepsItsPlaceThroughAMove()
+        NewWorkingFolder()
+        WriteFullDatabase()
+        Dim main = StartMainForm()
+        Try
+            WhenShown(Of DatabaseCategoriesForm)(
+                Sub(f)
+                    SelectOnly(f.PartsListView, 0)
+                    f.RenamePartButton.PerformClick()
+                    FinishLabelEdit(f.PartsListView, "mane")
+                    SelectOnly(f.PartsListView, 1)
+                    f.MovePartUpButton.PerformClick()
+                    f.ApplyButton.PerformClick()
+                End Sub)
+            Run(Sub() main.CategoriesToolStripMenuItem.PerformClick())
+
+            Assert.Equal({"body", "mane"}, LoadData(Of RMXGEN_Parts)("part.json").Order)
+            Assert.Equal({"body", "mane"}, LoadData(Of Dictionary(Of String, RMXGEN_Category))("category.json")("Male").Parts)
+        Finally
+            CloseMainForm(main)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ColourEditAfterARenameAndACategoryChangeKeepsThem()
+        NewWorkingFolder()
+        WriteFullDatabase()
+        Dim main = StartMainForm()
+        Try
+            WhenShown(Of DatabaseGradientsForm)(
+                Sub(f)
+                    ' Red is made of colour stops; the hue boxes are those of the other mode.
+                    Field(Of DatabaseGradientGeneratedForm)(f, "childGradientFormGenerated").SwitchGradientModeButton.PerformClick()
+                    RenameGradient(f, 0, "Crimson")
+                    f.EditGradientCategoryButton.PerformClick()
+                    f.EditGradientLabelComboBox.SelectedItem = "Other"
+                    Dim colours = Field(Of DatabaseGradientManualForm)(f, "childGradientFormManual")
+                    colours.HueNumericUpDown.Value = 90
+                    colours.ApplyChangesButton.PerformClick()
+                    f.ApplyButton.PerformClick()
+                End Sub)
+            Run(Sub() main.GradientsToolStripMenuItem.PerformClick())
+
+            Dim crimson = LoadData(Of Dictionary(Of String, RMXGEN_Gradient_JSON))("gradient.json")("Crimson")
+            Assert.Equal({"Crimson", "Other"}, {crimson.Name, crimson.Category})
+            Assert.NotEqual(120, CInt(New RMXGEN_Gradient(crimson).Data(255).R))
+        Finally
+            CloseMainForm(main)
+        End Try
+    End Sub
+
     ''' <summary>
     ''' The gradient keys shown in the main window's colour panel.
     ''' </summary>

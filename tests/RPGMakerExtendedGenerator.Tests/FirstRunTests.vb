@@ -91,13 +91,14 @@ Public Class FirstRunTests
     End Sub
 
     <Fact>
-    Public Sub ResourceTakesItsPartWhenItsIconIsReadFirst()
+    Public Sub ResourceTakesItsPartWhenItsIconIsReadFirstAndAStrayFileIsLeft()
         StartFirstRun("MZ")
         Dim icons = Path.Combine(Directory.GetCurrentDirectory(), "icons")
         SavePicture(Path.Combine(icons, "Variation", "Male", "icon_Beard_p02.png"), HairMask)
         Directory.CreateDirectory(Path.Combine(icons, "Face"))
         Dim pictures = Path.Combine(Directory.GetCurrentDirectory(), "pictures")
         SavePicture(Path.Combine(pictures, "Face", "Male", "FG_Beard_p02.png"), Grey)
+        SavePicture(Path.Combine(pictures, "Face", "Male", "notes.png"), Grey)
         Directory.CreateDirectory(Path.Combine(pictures, "Variation"))
 
         RunImport("folder", icons)
@@ -105,6 +106,7 @@ Public Class FirstRunTests
 
         Assert.Equal("Beard", Program.database.Resources("Imported_Male_Beard_p02").Part)
         Assert.Equal(2, Program.database.Resources("Imported_Male_Beard_p02").Files.Count)
+        Assert.False(File.Exists(Path.Combine("resources", "notes.png")), "A file of no known pattern was copied.")
     End Sub
 
 #Region "Helpers"
