@@ -155,14 +155,7 @@ Public Class DatabaseEditorTests
             End Sub)
         Run(Sub() main = StartMainForm())
         Try
-            WhenShown(Of DatabaseGradientsForm)(
-                Sub(f)
-                    f.ImportGradientsButton.PerformClick()
-                    f.ApplyButton.PerformClick()
-                End Sub)
-            WhenFileDialog(picture)
-            WhenShown(Of DatabaseGradientImportForm)(Sub(f) f.ImportButton.PerformClick())
-            Run(Sub() main.GradientsToolStripMenuItem.PerformClick())
+            ImportGradients(main, picture)
 
             Assert.Empty(Messages)
             Dim gradients = LoadData(Of Dictionary(Of String, RMXGEN_Gradient_JSON))("gradient.json")
@@ -193,14 +186,7 @@ Public Class DatabaseEditorTests
         End Using
         Dim main = StartMainForm()
         Try
-            WhenShown(Of DatabaseGradientsForm)(
-                Sub(f)
-                    f.ImportGradientsButton.PerformClick()
-                    f.ApplyButton.PerformClick()
-                End Sub)
-            WhenFileDialog(pack)
-            WhenShown(Of DatabaseGradientImportForm)(Sub(f) f.ImportButton.PerformClick())
-            Run(Sub() main.GradientsToolStripMenuItem.PerformClick())
+            ImportGradients(main, pack)
 
             Assert.Empty(Messages)
             Dim gradients = LoadData(Of Dictionary(Of String, RMXGEN_Gradient_JSON))("gradient.json")
@@ -240,14 +226,7 @@ Public Class DatabaseEditorTests
         WriteEmptyDatabase()
         main = StartMainForm()
         Try
-            WhenShown(Of DatabaseGradientsForm)(
-                Sub(f)
-                    f.ImportGradientsButton.PerformClick()
-                    f.ApplyButton.PerformClick()
-                End Sub)
-            WhenFileDialog(pack)
-            WhenShown(Of DatabaseGradientImportForm)(Sub(f) f.ImportButton.PerformClick())
-            Run(Sub() main.GradientsToolStripMenuItem.PerformClick())
+            ImportGradients(main, pack)
 
             Assert.Empty(Messages)
             Dim gradients = LoadData(Of Dictionary(Of String, RMXGEN_Gradient_JSON))("gradient.json")
@@ -513,6 +492,21 @@ Friend Module EditorDriver
         f.RenameGradientButton.PerformClick()
         f.EditGradientLabelTextBox.Text = name
         CallPrivate(f, "EditGradientLabelTextBox_Leave", f.EditGradientLabelTextBox, EventArgs.Empty)
+    End Sub
+
+    ''' <summary>
+    ''' Imports the gradients of filePath as the user does: Gradients menu, Import, the file, Import,
+    ''' then Apply in the gradient editor.
+    ''' </summary>
+    Public Sub ImportGradients(main As MainForm, filePath As String)
+        WhenShown(Of DatabaseGradientsForm)(
+            Sub(f)
+                f.ImportGradientsButton.PerformClick()
+                f.ApplyButton.PerformClick()
+            End Sub)
+        WhenFileDialog(filePath)
+        WhenShown(Of DatabaseGradientImportForm)(Sub(f) f.ImportButton.PerformClick())
+        Run(Sub() main.GradientsToolStripMenuItem.PerformClick())
     End Sub
 
     Public Sub SelectOnly(list As ListView, index As Integer)
