@@ -102,7 +102,7 @@ Public Class CategoryPartFilterForm
         ' Stays Nothing unless both a category and a part are selected.
         Dim partKey As String = Nothing
         If SelectedCategory IsNot Nothing AndAlso SelectedPart IsNot Nothing Then
-            partKey = SelectedCategory.Parts(MainFormManager.SelectedPartIndex)
+            partKey = PartList(MainFormManager.SelectedPartIndex)
         End If
 
         Logger.DebugEnd("CategoryPartFilterForm.GetPartKeyFromPartsListBox()", False)
