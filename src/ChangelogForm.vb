@@ -3,11 +3,26 @@ Public Class ChangelogForm
         Close()
     End Sub
 
+    ''' <summary>
+    ''' The box keeps drawing with the fonts it is given, so they live as long as the window and
+    ''' are released when it closes.
+    ''' </summary>
+    Private titleFont, subtitleFont, textFont As Font
+
     Private Sub ChangelogForm_Load(sender As Object, e As EventArgs) Handles Me.Load
         ColorScheme.ApplyFormColorScheme(Me, Program.chosenColorScheme)
         LogRichTextBox.BackColor = ColorScheme.ColorSchemeData("ListBackColor", Program.chosenColorScheme)
 
+        titleFont = New Font(Me.Font.Name, 14, FontStyle.Bold)
+        subtitleFont = New Font(Me.Font.Name, 12, FontStyle.Bold)
+        textFont = New Font(Me.Font.Name, 10, FontStyle.Regular)
         GenerateLogContents()
+    End Sub
+
+    Private Sub ChangelogForm_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+        titleFont.Dispose()
+        subtitleFont.Dispose()
+        textFont.Dispose()
     End Sub
 
     ''' <summary>
@@ -15,32 +30,32 @@ Public Class ChangelogForm
     ''' style; setting both every time keeps one entry's style from leaking into the next.
     ''' </summary>
     Private Sub AddLogTitle(text As String)
-        LogRichTextBox.SelectionFont = New Font(Me.Font.Name, 14, FontStyle.Bold)
+        LogRichTextBox.SelectionFont = titleFont
         LogRichTextBox.SelectionColor = ColorScheme.ColorSchemeData("GeneralForeColor", Program.chosenColorScheme)
         LogRichTextBox.AppendText($"{text}{Environment.NewLine}")
     End Sub
 
     Private Sub AddLogSubtitle(text As String)
-        LogRichTextBox.SelectionFont = New Font(Me.Font.Name, 12, FontStyle.Bold)
+        LogRichTextBox.SelectionFont = subtitleFont
         LogRichTextBox.SelectionColor = ColorScheme.ColorSchemeData("GeneralForeColor", Program.chosenColorScheme)
         LogRichTextBox.AppendText($"{text}{Environment.NewLine}")
     End Sub
 
     Private Sub AddLogBlankLine()
-        LogRichTextBox.SelectionFont = New Font(Me.Font.Name, 10, FontStyle.Regular)
+        LogRichTextBox.SelectionFont = textFont
         LogRichTextBox.SelectionColor = ColorScheme.ColorSchemeData("GeneralForeColor", Program.chosenColorScheme)
         LogRichTextBox.AppendText($"{Environment.NewLine}")
     End Sub
 
     Private Sub AddLogSeparator()
-        LogRichTextBox.SelectionFont = New Font(Me.Font.Name, 10, FontStyle.Regular)
+        LogRichTextBox.SelectionFont = textFont
         LogRichTextBox.SelectionColor = ColorScheme.ColorSchemeData("GeneralForeColor", Program.chosenColorScheme)
         ' The rule is a fixed 100 characters, not sized to the box width.
         LogRichTextBox.AppendText($"{New String("─"c, 100)}{Environment.NewLine}")
     End Sub
 
     Private Sub AddLogBullet(text As String)
-        LogRichTextBox.SelectionFont = New Font(Me.Font.Name, 10, FontStyle.Regular)
+        LogRichTextBox.SelectionFont = textFont
         LogRichTextBox.SelectionColor = ColorScheme.ColorSchemeData("GeneralForeColor", Program.chosenColorScheme)
         LogRichTextBox.AppendText($"⦿ {text}{Environment.NewLine}")
     End Sub
