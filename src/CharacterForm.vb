@@ -7,8 +7,8 @@ Public Class CharacterForm
     Private DebugTriggerFlagByCode_ElementsListView As Boolean = False
 
     ''' <summary>
-    ''' Number of timer ticks since the current press, capped at MaxMouseTimerCounter. It is reset
-    ''' on each new press.
+    ''' Number of timer ticks since the current press, capped at MaxMouseTimerCounter + 1 once a
+    ''' repeat has fired. It is reset on each new press.
     ''' </summary>
     Private MouseTimerCounter As Integer = 0
     Private Const MaxMouseTimerCounter As Integer = 2
@@ -187,6 +187,7 @@ Public Class CharacterForm
         ' CharacterHandler.CurrentCharacter must be set here.
         Dim form As New CreditsForm(CharacterHandler.CurrentCharacter.Credits, CharacterHandler.CurrentCharacter.Notes)
         form.ShowDialog(MainFormManager.MainForm)
+        form.Dispose()
         Logger.DebugEndHandler("CharacterForm.ShowCreditsButton_Click()")
     End Sub
 
@@ -323,10 +324,10 @@ Public Class CharacterForm
     Private Sub OffsetRotationButton_MouseUp(sender As Object, e As MouseEventArgs) Handles OffsetUpButton.MouseUp, OffsetRightButton.MouseUp, OffsetLeftButton.MouseUp, OffsetDownButton.MouseUp, RotationLeftButton.MouseUp, RotationRightButton.MouseUp
         Logger.DebugStartHandler("CharacterForm.OffsetRotationButton_MouseUp(" & DirectCast(sender, Button).Name & ")")
 
-        ' A release before the counter reaches MaxMouseTimerCounter counts as a single click and
+        ' A release before any repeat has fired counts as a single click and
         ' applies exactly one step. Once the timer has started repeating, the release adds
         ' nothing.
-        If MouseTimerCounter < MaxMouseTimerCounter Then
+        If MouseTimerCounter <= MaxMouseTimerCounter Then
             ProceedOffsetRotationButtonEffect()
         End If
 
@@ -348,6 +349,7 @@ Public Class CharacterForm
             MouseTimerCounter += 1
 
         Else
+            MouseTimerCounter = MaxMouseTimerCounter + 1
             ProceedOffsetRotationButtonEffect()
         End If
 
@@ -486,6 +488,7 @@ Public Class CharacterForm
         ' UpdateElementActionsState(True).
         Dim form As New DatabaseResourcesForm(SelectedElement.Resource.Name)
         form.ShowDialog(MainFormManager.MainForm)
+        form.Dispose()
 
         Logger.DebugEndHandler("CharacterForm.EditResourceToolStripMenuItem_Click()")
     End Sub
