@@ -309,7 +309,6 @@ Module CharacterHandler
                     newElement.Parent.PropagatedMaskColors(maskColor.Key) = maskColor.Value
                 Else
                     warnings.Add($"Mask color {maskColor.Key} is set to propagated in the current database, and gradient color {maskColor.Value} doesn't exist. All corresponding elements will be set to default color.")
-                    newElement.Parent.PropagatedMaskColors(maskColor.Key) = maskColor.Value
                 End If
             Else
                 warnings.Add($"Unknown Mask Color {maskColor.Key}. Data skipped.")
