@@ -20,10 +20,6 @@ Public Class ColorForm
         ' Display information about the character's masks color
         Logger.DebugStart("ColorForm.RefreshPanel()", False)
 
-        ' The mask list is filled before the tabs are rebuilt. On the first call there are no tabs
-        ' yet, and the tab switch it triggers exits early.
-        RefreshMaskColorList()
-
         ' Create the gradient category tab
         GradientTabs.SuspendLayout()
         ' AddGradientIcons indexes the dictionaries that CreateTabs builds, so it must run after
@@ -31,6 +27,10 @@ Public Class ColorForm
         CreateTabs()
         AddGradientIcons()
         GradientTabs.ResumeLayout()
+
+        ' The mask list is filled after the tabs are rebuilt, so the tab switch it triggers
+        ' selects a page that stays in place.
+        RefreshMaskColorList()
 
         Logger.DebugEnd("ColorForm.RefreshPanel()", False)
     End Sub
@@ -91,7 +91,11 @@ Public Class ColorForm
         Logger.DebugStart("ColorForm.CreateTabs()", False)
 
         DebugTriggerFlagByCode_TabColorListView = New Dictionary(Of String, Boolean)
+        Dim oldPages As TabPage() = GradientTabs.TabPages.Cast(Of TabPage)().ToArray()
         GradientTabs.TabPages.Clear()
+        For Each oldPage As TabPage In oldPages
+            oldPage.Dispose()
+        Next
         imageListControls = New Dictionary(Of String, ImageList)
         listViewControls = New Dictionary(Of String, ListView)
         GradientsImageList.Images.Clear()
@@ -276,7 +280,8 @@ Public Class ColorForm
 
     Private Sub CreateNewGradientsToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles CreateNewGradientsToolStripMenuItem.Click
         ' Create the database form
-        Dim databaseGradientsForm As New DatabaseGradientsForm(False)
-        databaseGradientsForm.ShowDialog(Me)
+        Using databaseGradientsForm As New DatabaseGradientsForm(False)
+            databaseGradientsForm.ShowDialog(Me)
+        End Using
     End Sub
 End Class
