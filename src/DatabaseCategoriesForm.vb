@@ -683,6 +683,7 @@ Public Class DatabaseCategoriesForm
 
     Private Sub EditTextBox_KeyDown(sender As Object, e As KeyEventArgs) Handles EditTextBox.KeyDown
         If e.KeyCode = Keys.Escape Then
+            EditTextBox.Tag = Nothing
             EditTextBox.Visible = False
         End If
         If e.KeyCode = Keys.Enter Then
