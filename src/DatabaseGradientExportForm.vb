@@ -46,7 +46,7 @@ Public Class DatabaseGradientExportForm
 
     Private Sub ExportButton_Click(sender As Object, e As EventArgs) Handles ExportButton.Click
 
-        Dim saveFileDialog As New SaveFileDialog With {
+        Using saveFileDialog As New SaveFileDialog With {
             .CheckPathExists = True,
             .Filter = "RPG Maker Extended Generator Gradient File v3 (*.rxgg3)|*.rxgg3",
             .OverwritePrompt = True,
@@ -68,6 +68,7 @@ Public Class DatabaseGradientExportForm
             GradientHandler.SaveRXGG3File(saveFileDialog.FileName, exportGradients)
 
         End If
+        End Using
 
         ' The form closes even when the save dialog is cancelled.
         Close()
