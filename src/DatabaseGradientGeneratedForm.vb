@@ -84,7 +84,12 @@ Public Class DatabaseGradientGeneratedForm
         ' parent preview. False only reassigns the image, for changes that affect markers alone.
         If refreshGradientPicture Then
             currentColorArray = temporaryGradient.ColorArray()
+            Dim oldPicture As Bitmap = currentPicture
             currentPicture = temporaryGradient.Picture(35)
+            GradientPictureBox.Image = currentPicture
+            If oldPicture IsNot Nothing AndAlso oldPicture IsNot currentPicture Then
+                oldPicture.Dispose()
+            End If
             parentGradientForm.RefreshPreview()
         End If
         GradientPictureBox.Image = currentPicture
@@ -112,14 +117,18 @@ Public Class DatabaseGradientGeneratedForm
                 DrawPoint(e.Graphics, x, y, Brushes.Black, 7)
                 DrawPoint(e.Graphics, x, y, Brushes.White, 5)
             End If
-            ' The ghost marker shows where the dragged point will land. It is drawn only while a
-            ' real drag is in progress.
-            If draggingStartIndex > -1 And draggingEndIndex > -1 And draggingStartIndex <> draggingEndIndex Then
-                Dim x1 As Integer = CInt(Int(draggingEndIndex * ratio))
-                DrawPoint(e.Graphics, x1, y, New SolidBrush(Color.FromArgb(128, Color.Black)), 7)
-                DrawPoint(e.Graphics, x1, y, New SolidBrush(Color.FromArgb(128, Color.White)), 5)
-            End If
         Next
+        ' The ghost marker shows where the dragged point will land. It is drawn only while a
+        ' real drag is in progress.
+        If draggingStartIndex > -1 And draggingEndIndex > -1 And draggingStartIndex <> draggingEndIndex Then
+            Dim ratio As Double = GradientPictureBox.Width / 256
+            Dim y As Integer = CInt(Int(GradientPictureBox.Height / 2))
+            Dim x1 As Integer = CInt(Int(draggingEndIndex * ratio))
+            Using blackBrush As New SolidBrush(Color.FromArgb(128, Color.Black)), whiteBrush As New SolidBrush(Color.FromArgb(128, Color.White))
+                DrawPoint(e.Graphics, x1, y, blackBrush, 7)
+                DrawPoint(e.Graphics, x1, y, whiteBrush, 5)
+            End Using
+        End If
         Logger.DebugEndHandler("DatabaseGradientGeneratedForm.GradientPictureBox_Paint()", True)
     End Sub
 
@@ -158,11 +167,13 @@ Public Class DatabaseGradientGeneratedForm
                 closestrightPoint = t
             End If
         Next
-        If (x - closestLeftPoint > closestrightPoint - x) Then
+        Dim hasLeft As Boolean = temporaryGradient.Data.ContainsKey(closestLeftPoint)
+        Dim hasRight As Boolean = temporaryGradient.Data.ContainsKey(closestrightPoint)
+        If hasRight AndAlso (Not hasLeft OrElse x - closestLeftPoint > closestrightPoint - x) Then
             If closestrightPoint - x <= radius Then
                 closestPoint = closestrightPoint
             End If
-        Else
+        ElseIf hasLeft Then
             If x - closestLeftPoint <= radius Then
                 closestPoint = closestLeftPoint
             End If
@@ -293,7 +304,7 @@ Public Class DatabaseGradientGeneratedForm
     Private Sub EditPointColor()
         Logger.DebugStart("DatabaseGradientGeneratedForm.EditPointColor()", False)
         IndexLabel.Text = "---"
-        Dim colorDialog1 As New ColorDialog() With {
+        Using colorDialog1 As New ColorDialog() With {
             .AllowFullOpen = True,
             .Color = temporaryGradient.Data(selectedPoint).ToColor,
             .FullOpen = True
@@ -306,6 +317,7 @@ Public Class DatabaseGradientGeneratedForm
             DiscardChangesButton.Enabled = True
             temporaryGradient.Data(selectedPoint) = New RMXGEN_Color(colorDialog1.Color)
         End If
+        End Using
         RefreshGradient(True)
         Logger.DebugEnd("DatabaseGradientGeneratedForm.EditPointColor()", False)
     End Sub
