@@ -110,6 +110,7 @@ Partial Class DatabaseGradientImportForm
         '
         'CancelImportButton
         '
+        Me.CancelImportButton.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.CancelImportButton.Location = New System.Drawing.Point(398, 481)
         Me.CancelImportButton.Name = "CancelImportButton"
         Me.CancelImportButton.Size = New System.Drawing.Size(125, 30)
