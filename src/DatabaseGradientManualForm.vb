@@ -140,7 +140,11 @@ Public Class DatabaseGradientManualForm
 
         Dim lastPicture As Bitmap = ImageProcessor.AdjustHSLBC(currentPicture, hueVal, saturationVal, lightnessVal, brightnessVal, contrastVal)
 
+        Dim previousPicture As Image = GradientPictureBox.Image
         GradientPictureBox.Image = lastPicture
+        If previousPicture IsNot Nothing AndAlso previousPicture IsNot currentPicture AndAlso previousPicture IsNot lastPicture Then
+            previousPicture.Dispose()
+        End If
 
         ' The working gradient is rebuilt from the adjusted picture as Imported, keeping only the
         ' original name and category. This also happens when all values are zero.
