@@ -660,6 +660,7 @@ Public Class DatabaseGradientsForm
     Private Sub EditGradientLabelTextBox_KeyDown(sender As Object, e As KeyEventArgs) Handles EditGradientLabelTextBox.KeyDown
         If e.KeyCode = Keys.Escape Then
             Logger.DebugStartHandler("DatabaseGradientsForm.EditGradientLabelTextBox_KeyDown(e.KeyChar=Keys.Escape)", False)
+            EditGradientLabelTextBox.Text = CStr(EditGradientLabelTextBox.Tag)
             EditGradientLabelTextBox.Visible = False
             Logger.DebugEndHandler("DatabaseGradientsForm.EditGradientLabelTextBox_KeyDown(e.KeyChar=Keys.Escape)", False)
         End If
@@ -1013,7 +1014,7 @@ Public Class DatabaseGradientsForm
     End Sub
 
     Private Sub CategoryListView_DoubleClick(sender As Object, e As EventArgs) Handles CategoryListView.DoubleClick
-        If CategoryListView.SelectedItems.Count > 0 Then
+        If CategoryListView.SelectedItems.Count > 0 AndAlso categoryKeyList(CategoryListView.SelectedIndices(0)) <> "Other" Then
             editedCategoryKey = categoryKeyList(CategoryListView.SelectedIndices(0))
             CategoryListView.SelectedItems(0).BeginEdit()
         End If
@@ -1059,6 +1060,7 @@ Public Class DatabaseGradientsForm
         If CategoryListView.SelectedItems.Count > 0 Then
             If Not RemovalConfirmationCheckBox.Checked OrElse MessageBox.Show("Are you sure you want to delete this gradient category? All associated gradients will be moved to the 'Other' category. Mask colors will also lose this category and will be assigned to 'Other' if they have no categories left.", "Confirm gradient category deletion", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
                 ProcessRemoveCategory(categoryKeyList(CategoryListView.SelectedIndices(0)))
+                categoryKeyList.RemoveAt(CategoryListView.SelectedIndices(0))
 
                 CategoryListView.Items.Remove(CategoryListView.SelectedItems(0))
 
@@ -1595,7 +1597,7 @@ Public Class DatabaseGradientsForm
         d.Filter = "Gradient files (*.png, *.rxgg3, *.rxgg2)|*.png;*.rxgg3;*.rxgg2|Gradients PNG files (*.png)|*.png|RPG Maker Extended Generator Gradient file v3 (*.rxgg3)|*.rxgg3|RPG Maker Extended Generator Gradient file v2 (*.rxgg2)|*.rxgg2"
 
         If d.ShowDialog = DialogResult.OK Then
-            Select Case IO.Path.GetExtension(d.FileName)
+            Select Case IO.Path.GetExtension(d.FileName).ToLowerInvariant()
                 Case ".png" : ImportGradientsPNG(d.FileName)
                 Case ".rxgg3" : ImportGradientsRXGG3(d.FileName)
                 Case ".rxgg2" : ImportGradientsRXGG2(d.FileName)
@@ -1612,9 +1614,12 @@ Public Class DatabaseGradientsForm
     ''' </summary>
     Private Sub ImportGradientsPNG(filePath As String)
         Try
-            Dim tempFile As New Bitmap(filePath)
+            Dim sizeOk As Boolean
+            Using tempFile As New Bitmap(filePath)
+                sizeOk = tempFile.Height Mod 4 = 0 And tempFile.Width = 256
+            End Using
 
-            If tempFile.Height Mod 4 = 0 And tempFile.Width = 256 Then
+            If sizeOk Then
                 Dim myNewGradient As List(Of RMXGEN_Gradient) = GradientHandler.LoadGradientFile(filePath)
 
                 Dim sb As New DatabaseGradientImportForm(IO.Path.GetFileNameWithoutExtension(filePath), myGradients, myNewGradient)
