@@ -14,15 +14,15 @@ Module DatabaseHandler
     Private Const Version_1_00 As Integer = 1
 
     ''' <summary>
-    ''' Seeds the store from defaults/&lt;makerVersion&gt;, which is resolved against the current
-    ''' working directory and not the executable's folder. If that folder is absent,
+    ''' Seeds the store from defaults/&lt;makerVersion&gt;, which is resolved against the
+    ''' executable's folder and not the current working directory. If that folder is absent,
     ''' Directory.GetFiles throws before anything is loaded.
     ''' </summary>
     Public Function InitializeDatabaseForMaker(makerVersion As String) As RMXGEN_Database
         Log.Information($"Initializing database for RPG Maker {makerVersion}.")
 
         Dim newDatabase As New RMXGEN_Database
-        Dim defaultsPath As String = Path.Combine(Path.Combine(Directory.GetCurrentDirectory, "defaults"), makerVersion)
+        Dim defaultsPath As String = Path.Combine(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "defaults"), makerVersion)
 
         Dim targetDirectory As String = newDatabase.DatabaseDirectory
         If (Not Directory.Exists(targetDirectory)) Then
@@ -236,7 +236,7 @@ Module DatabaseHandler
             Dim newGradients As New Dictionary(Of String, RMXGEN_Gradient_JSON)
             Dim versionNumber As Integer
 
-            Using fs As New FileStream(filePath, FileMode.Open)
+            Using fs As New FileStream(filePath, FileMode.Open, FileAccess.Read)
                 Using archive As New ZipArchive(fs, ZipArchiveMode.Read)
                     For Each entry As ZipArchiveEntry In archive.Entries
                         Select Case entry.Name
