@@ -71,8 +71,8 @@ Public Class DatabaseMaskColorsForm
             newItem.SubItems.Add(myMaskColors(maskKey).Name)
             newItem.SubItems.Add(If(myMaskColors(maskKey).Propagates, "Yes", "No"))
             Dim colorBit As New Bitmap(16, 16)
-            Using graphic As Graphics = Graphics.FromImage(colorBit)
-                graphic.FillRectangle(New SolidBrush(myMaskColors(maskKey).Color.ToColor()), New Rectangle(0, 0, 16, 16))
+            Using graphic As Graphics = Graphics.FromImage(colorBit), brush As New SolidBrush(myMaskColors(maskKey).Color.ToColor())
+                graphic.FillRectangle(brush, New Rectangle(0, 0, 16, 16))
             End Using
             ColorImageList.Images.Add(maskKey, colorBit)
             newItem.ImageKey = maskKey
@@ -152,6 +152,7 @@ Public Class DatabaseMaskColorsForm
     Private Sub EditLabelTextBox_KeyDown(sender As Object, e As KeyEventArgs) Handles EditLabelTextBox.KeyDown
         If e.KeyCode = Keys.Escape Then
             Logger.DebugStartHandler("DatabaseMaskColorsForm.EditLabelTextBox_KeyDown(e.KeyChar=Keys.Escape)", False)
+            EditLabelTextBox.Tag = Nothing
             EditLabelTextBox.Visible = False
             Logger.DebugEndHandler("DatabaseMaskColorsForm.EditLabelTextBox_KeyDown(e.KeyChar=Keys.Escape)", False)
         End If
@@ -317,8 +318,8 @@ Public Class DatabaseMaskColorsForm
         myMaskColors(maskKey).Color = New RMXGEN_Color(newColor)
         ' Visual part
         Dim colorBit As New Bitmap(16, 16)
-        Using graphic As Graphics = Graphics.FromImage(colorBit)
-            graphic.FillRectangle(New SolidBrush(myMaskColors(maskKey).Color.ToColor()), New Rectangle(0, 0, 16, 16))
+        Using graphic As Graphics = Graphics.FromImage(colorBit), brush As New SolidBrush(myMaskColors(maskKey).Color.ToColor())
+            graphic.FillRectangle(brush, New Rectangle(0, 0, 16, 16))
         End Using
         ' Images are stored by mask key. Removing one shifts the positions of the others, so each
         ' row's ImageKey is set again to make the list view resolve the current images.
@@ -370,11 +371,15 @@ Public Class DatabaseMaskColorsForm
             ' Visual part
             ColorImageList.Images.RemoveByKey(oldItemKey)
             Dim colorBit As New Bitmap(16, 16)
-            Using graphic As Graphics = Graphics.FromImage(colorBit)
-                graphic.FillRectangle(New SolidBrush(myMaskColors(newItemKey).Color.ToColor()), New Rectangle(0, 0, 16, 16))
+            Using graphic As Graphics = Graphics.FromImage(colorBit), brush As New SolidBrush(myMaskColors(newItemKey).Color.ToColor())
+                graphic.FillRectangle(brush, New Rectangle(0, 0, 16, 16))
             End Using
             ColorImageList.Images.Add(newItemKey, colorBit)
             MaskColorListView.Items(itemIndex).ImageKey = newItemKey
+            For rowIndex As Integer = 0 To maskColorsKeyList.Count - 1
+                MaskColorListView.Items(rowIndex).ImageKey = maskColorsKeyList(rowIndex)
+            Next
+            MaskColorListView.Refresh()
             ' Resources
             For Each resourceKVP As KeyValuePair(Of String, RMXGEN_Resource) In myResources
                 ' Resource files that point to the old key are repointed to the new one in the
@@ -645,8 +650,8 @@ Public Class DatabaseMaskColorsForm
         maskColorsKeyList.Add(key)
         ' Visuals
         Dim colorBit As New Bitmap(16, 16)
-        Using graphic As Graphics = Graphics.FromImage(colorBit)
-            graphic.FillRectangle(New SolidBrush(color.ToColor()), New Rectangle(0, 0, 16, 16))
+        Using graphic As Graphics = Graphics.FromImage(colorBit), brush As New SolidBrush(color.ToColor())
+            graphic.FillRectangle(brush, New Rectangle(0, 0, 16, 16))
         End Using
         ColorImageList.Images.Add(key, colorBit)
         ' Finally
