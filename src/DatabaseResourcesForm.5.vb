@@ -65,6 +65,7 @@ Partial Public Class DatabaseResourcesForm
                     ActChange()
                 Else
                     MessageBox.Show("Icons must have a 64x64 dimension. Please select a file with this size.", "Incorrect dimension", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    selectedIcon.Dispose()
                 End If
             End If
         End If
@@ -686,7 +687,7 @@ Partial Public Class DatabaseResourcesForm
                 isMaskColorField = (coloringMode = RMXGEN_Template.COLOR_MODE.Mask)
             End If
         End If
-        EditFileMaskColorToolStripMenuItem.Enabled = isMaskNumberField
+        EditFileMaskColorToolStripMenuItem.Enabled = isMaskColorField
         EditFileNumberToolStripMenuItem.Enabled = isMaskNumberField
         EditFileTypeToolStripMenuItem.Enabled = isMaskColorField
     End Sub
