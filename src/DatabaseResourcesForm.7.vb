@@ -182,8 +182,13 @@ Partial Public Class DatabaseResourcesForm
 
             Dim editedFileResource As FileEdit = editedResources(resourceKey).EditedFiles(newFileKey)
 
-            ' The copy gets the source file's picture as a changed picture.
-            editedFileResource.NewPicture = LoadFilePictureFromFile(resourceKey, fileKey)
+            ' The copy gets the source file's picture as a changed picture, including a pending one.
+            Dim sourceFileEdit As FileEdit = Nothing
+            If editedResources(resourceKey).EditedFiles.TryGetValue(fileKey, sourceFileEdit) AndAlso sourceFileEdit.PictureChanged Then
+                editedFileResource.NewPicture = If(sourceFileEdit.NewPicture Is Nothing, Nothing, New Bitmap(sourceFileEdit.NewPicture))
+            Else
+                editedFileResource.NewPicture = LoadFilePictureFromFile(resourceKey, fileKey)
+            End If
             editedFileResource.PictureChanged = True
             editedFileResource.Removed = False
             editedFileResource.Created = True
@@ -315,7 +320,7 @@ Partial Public Class DatabaseResourcesForm
 
         If resourceKey IsNot Nothing And SelectedFile() IsNot Nothing Then
             Logger.DebugStart("DatabaseResourcesForm.TriggerResourceFilePictureEdition()", False)
-            Dim fileExplorer As OpenFileDialog = New OpenFileDialog With {
+            Using fileExplorer As OpenFileDialog = New OpenFileDialog With {
                     .CheckFileExists = True,
                     .CheckPathExists = True,
                     .Filter = "PNG Image (*.png)|*.png",
@@ -326,6 +331,7 @@ Partial Public Class DatabaseResourcesForm
             If fileExplorer.ShowDialog() = DialogResult.OK Then
                 ProcessResourceFilePictureEdition(fileExplorer.FileName)
             End If
+            End Using
         End If
         Logger.DebugEnd("DatabaseResourcesForm.ProceedIconEdition()", False)
     End Sub
