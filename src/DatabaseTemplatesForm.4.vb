@@ -228,7 +228,7 @@ Partial Public Class DatabaseTemplatesForm
     End Function
 
     Private Function SelectedLayer() As String
-        Return If(IsAnyTemplateSelected(), SelectedTemplate().LayerOrder(LayerOrderListView.SelectedIndices(0)), Nothing)
+        Return If(IsAnyTemplateSelected() AndAlso IsAnyLayerSelected(), SelectedTemplate().LayerOrder(LayerOrderListView.SelectedIndices(0)), Nothing)
     End Function
 
     Private Function SelectedTemplateConfiguration() As RMXGEN_TemplateConfiguration
