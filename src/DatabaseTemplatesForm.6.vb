@@ -24,14 +24,16 @@ Partial Public Class DatabaseTemplatesForm
 
     ''' <summary>
     ''' Accepts two unsigned digit runs separated by ";", with optional spaces around them, such as
-    ''' "16;16" or " 16 ; 16 ". Signs, decimals and other separators fail.
+    ''' "16;16" or " 16 ; 16 ". Signs, decimals, other separators and runs too large for an
+    ''' Integer fail.
     ''' </summary>
     Private Function IsValidXYFormat(ByVal text As String) As Boolean
         Dim pattern As String = "^\s*(\d+)\s*;\s*(\d+)\s*$"
         Dim regex As New Regex(pattern)
         Dim match As Match = regex.Match(text)
 
-        Return match.Success
+        Dim parsed As Integer
+        Return match.Success AndAlso Integer.TryParse(match.Groups(1).Value, parsed) AndAlso Integer.TryParse(match.Groups(2).Value, parsed)
     End Function
 
     ''' <summary>
@@ -251,7 +253,7 @@ Partial Public Class DatabaseTemplatesForm
                     Else
                         Dim editedItem2 As EditedItem = TemplateEditTextBox.Tag
                         Dim lvSubItem As ListViewItem.ListViewSubItem = editedItem2.item
-                        lvSubItem.Text = TemplateEditTextBox.Text
+                        lvSubItem.Text = newTemplateKey
                         'We update the template key
                         Dim template As RMXGEN_Template = SelectedTemplate()
                         ' Key is set before cloning, so the copy stored under the new key carries
