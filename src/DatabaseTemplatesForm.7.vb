@@ -252,7 +252,7 @@ Partial Public Class DatabaseTemplatesForm
         rect.X += TemplateConfigurationListView.Location.X + 2
         rect.Y += TemplateConfigurationListView.Location.Y + 2
         ' Limit the dimension to the current windows, so scroll bar are displayed in the text box.
-        Dim maxWidth = TemplateConfigurationListView.Width - rect.X
+        Dim maxWidth = TemplateConfigurationListView.Location.X + TemplateConfigurationListView.Width - rect.X
         ' The width is capped so the box does not run past the list view's right edge, and long
         ' text wraps inside it instead.
         rect.Width = Math.Min(TemplateConfigurationListView.Columns(columnIndex).Width, maxWidth)
@@ -400,7 +400,7 @@ Partial Public Class DatabaseTemplatesForm
 
             Dim item = DirectCast(TemplateConfigurationEditTextBox.Tag, EditedItem).item
             ' Update the displayed value
-            item.Text = TemplateConfigurationEditTextBox.Text
+            item.Text = newKey
 
             ' newKey is known to be absent, so adding before removing cannot collide.
             ' templateConfigurationKeyList gets the new key at the same index, keeping it aligned
