@@ -293,8 +293,9 @@ Partial Public Class DatabaseTemplatesForm
         ' The opacity replaces the color's own alpha. A value of 128 is about half transparent,
         ' and 32 gives the light darkening used for hover.
         Dim myColor As Color = Color.FromArgb(opacity, fillColor.R, fillColor.G, fillColor.B)
-        Dim myBrush As Brush = New SolidBrush(myColor)
-        g.FillRectangle(myBrush, rect)
+        Using myBrush As Brush = New SolidBrush(myColor)
+            g.FillRectangle(myBrush, rect)
+        End Using
 
     End Sub
 
@@ -310,8 +311,9 @@ Partial Public Class DatabaseTemplatesForm
         borderRectangle.Y = rect.Y + delta
         borderRectangle.Width = rect.Width - 2 * delta
         borderRectangle.Height = rect.Height - 2 * delta
-        Dim myPen As Pen = New Pen(New SolidBrush(borderColor))
-        g.DrawRectangle(myPen, borderRectangle)
+        Using myBorderBrush As New SolidBrush(borderColor), myPen As Pen = New Pen(myBorderBrush)
+            g.DrawRectangle(myPen, borderRectangle)
+        End Using
 
     End Sub
 
@@ -340,13 +342,14 @@ Partial Public Class DatabaseTemplatesForm
     Private Sub PreviewDrawText(g As Graphics, text As String, fontColor As Color, rect As Rectangle)
 
         Dim myStringSize As SizeF = g.MeasureString(text, Me.Font)
-        Dim myBrush As SolidBrush = New SolidBrush(fontColor)
-        ' This centres the text. For example, a 60-pixel string in a 100-pixel rect starts 20
-        ' pixels in. Text wider than the rect gets a negative offset and spills past both sides.
-        Dim drawLocationX As Single = rect.X + (rect.Width - myStringSize.Width) / 2
-        Dim drawLocationY As Single = rect.Y + (rect.Height - myStringSize.Height) / 2
-        g.TextRenderingHint = System.Drawing.Text.TextRenderingHint.ClearTypeGridFit
-        g.DrawString(text, Me.Font, myBrush, drawLocationX, drawLocationY)
+        Using myBrush As SolidBrush = New SolidBrush(fontColor)
+            ' This centres the text. For example, a 60-pixel string in a 100-pixel rect starts 20
+            ' pixels in. Text wider than the rect gets a negative offset and spills past both sides.
+            Dim drawLocationX As Single = rect.X + (rect.Width - myStringSize.Width) / 2
+            Dim drawLocationY As Single = rect.Y + (rect.Height - myStringSize.Height) / 2
+            g.TextRenderingHint = System.Drawing.Text.TextRenderingHint.ClearTypeGridFit
+            g.DrawString(text, Me.Font, myBrush, drawLocationX, drawLocationY)
+        End Using
 
     End Sub
 
