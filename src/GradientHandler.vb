@@ -98,10 +98,11 @@ Module GradientHandler
     Public Function LoadGradientFile(filePath As String) As List(Of RMXGEN_Gradient)
         Dim gradients As New List(Of RMXGEN_Gradient)
         If (File.Exists(filePath)) Then
-            Dim bmpGradient As New Bitmap(filePath)
-            For i As Integer = 0 To bmpGradient.Height - 1 Step 4
-                gradients.Add(New RMXGEN_Gradient(bmpGradient, i))
-            Next
+            Using bmpGradient As New Bitmap(filePath)
+                For i As Integer = 0 To bmpGradient.Height - 1 Step 4
+                    gradients.Add(New RMXGEN_Gradient(bmpGradient, i))
+                Next
+            End Using
         End If
         Return gradients
     End Function
