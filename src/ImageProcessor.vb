@@ -30,9 +30,9 @@ Module ImageProcessor
             ' Resolution is forced to 96 DPI below, so DrawImage at a point draws at pixel size
             ' whatever the file stored.
             Dim bmp As Bitmap
-            Using ms As New IO.MemoryStream(fileBytes)
-                bmp = New Bitmap(ms)
-            End Using
+            ' The stream stays open for the bitmap's lifetime, since GDI+ may read it again later.
+            Dim ms As New IO.MemoryStream(fileBytes)
+            bmp = New Bitmap(ms)
 
             ' Ensure Default DPI of 96
             bmp.SetResolution(96, 96)
@@ -112,6 +112,10 @@ Module ImageProcessor
                 g.DrawString(line, font, blackBrush, x, yStart)
                 yStart += textSize.Height ' Move to the next line
             Next
+            overlayBrush.Dispose()
+            font.Dispose()
+            blackBrush.Dispose()
+            whiteBrush.Dispose()
         End Using
         Logger.DebugEnd($"ImageProcessor.LoadEmptyIcon(resourceName={resourceName})", debugAsync)
         Return bitmap
@@ -203,6 +207,7 @@ Module ImageProcessor
             Case PixelFormat.Format32bppArgb
                 uniqueColors = Get32bppArgbImageColors(rgbValues, bmpData)
             Case Else
+                bmp.UnlockBits(bmpData)
                 Throw New NotSupportedException("Unsupported pixel size")
         End Select
         bmp.UnlockBits(bmpData)
@@ -220,8 +225,10 @@ Module ImageProcessor
         ' The path is relative to the resource directory. Unlike LoadIcon, a missing file throws
         ' from the Bitmap constructor instead of returning Nothing.
         Dim fullPath = IO.Path.Combine(Program.database.ResourceDirectory, filePath)
-        Dim bitmap As New Bitmap(fullPath)
-        Dim colors = GetImageColors(bitmap)
+        Dim colors As List(Of Color)
+        Using bitmap As New Bitmap(fullPath)
+            colors = GetImageColors(bitmap)
+        End Using
         Logger.DebugEnd($"ImageProcessor.GetImageColors(filePath={filePath})")
         Return colors
     End Function
@@ -549,6 +556,7 @@ Module ImageProcessor
         ' The mask is locked with the original's rectangle, so it must be at least as large as the
         ' original or LockBits throws.
         Dim maskData As BitmapData = maskBitmap.LockBits(rect, ImageLockMode.ReadOnly, maskBitmap.PixelFormat)
+        Try
 
         Dim length As Integer = Math.Abs(bmpData.Stride) * bmpData.Height
         Dim maskLength As Integer = Math.Abs(maskData.Stride) * maskData.Height
@@ -610,10 +618,11 @@ Module ImageProcessor
 
         ' Copy the modified pixel data back to the bitmap
         Marshal.Copy(bytes, 0, bmpData.Scan0, length)
-
-        ' Unlock the bitmap bits
-        modifiedBitmap.UnlockBits(bmpData)
-        maskBitmap.UnlockBits(maskData)
+        Finally
+            ' Unlock the bitmap bits
+            modifiedBitmap.UnlockBits(bmpData)
+            maskBitmap.UnlockBits(maskData)
+        End Try
 
         Logger.DebugEnd($"ImageProcessor.ColorBitmapWithMask()")
 
@@ -794,6 +803,8 @@ Module ImageProcessor
                 Next
             Next
         End Using
+        brush1.Dispose()
+        brush2.Dispose()
         Logger.DebugEnd($"ImageProcessor.CheckerBoard(width={width},height={height})")
         Return bitmap
     End Function
@@ -835,6 +846,8 @@ Module ImageProcessor
                 Next
             Next
         End Using
+        brush1.Dispose()
+        brush2.Dispose()
         Logger.DebugEnd($"ImageProcessor.CheckerBoard(nX={nX},ny={ny}, tileWidth={tileWidth}, tileHeight={tileHeight})")
         Return bitmap
     End Function
