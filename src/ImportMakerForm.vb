@@ -11,6 +11,8 @@ Public Class ImportMakerForm
 
     Private hasImported As Boolean
 
+    Private isImporting As Boolean
+
     Public Sub New(selectedRule As String)
         Logger.DebugStartHandler("ImportMakerForm.New()", False)
         ' Cet appel est requis par le concepteur.
@@ -217,7 +219,12 @@ Public Class ImportMakerForm
             Return False
         End If
 
-        Dim directories As String() = Directory.GetDirectories(folderPath)
+        Dim directories As String()
+        Try
+            directories = Directory.GetDirectories(folderPath)
+        Catch ex As UnauthorizedAccessException
+            Return False
+        End Try
 
         ' At least two subfolders are required, and one of them must be named "Variation"
         ' (case-sensitive). For example, {Face, Variation} passes but {Variation} alone fails.
@@ -286,20 +293,26 @@ Public Class ImportMakerForm
     End Sub
 
     Private Async Sub StartImportProcess()
+        If isImporting Then
+            Exit Sub
+        End If
+        isImporting = True
+        Dim ruleKey As String = selectedRule
         Dim sourcePath As String = TextBoxPath.Text
         ' Resources go under the current working directory, which is not necessarily the
         ' executable's folder.
         Dim resourcesDirectory As String = Path.Combine(Directory.GetCurrentDirectory(), "resources")
-        Dim resourceHandler As New ResourceHandler(rules(selectedRule), sourcePath, resourcesDirectory, ProgressBarImportation, Program.database)
+        Dim resourceHandler As New ResourceHandler(rules(ruleKey), sourcePath, resourcesDirectory, ProgressBarImportation, Program.database)
         LabelImportationStatus.Text = "Importing resources..."
         ' The import is awaited, so the UI stays responsive. Gradients are loaded only after all
         ' resources have been imported.
         Await resourceHandler.ImportMVMZFolder()
-        If rules(selectedRule).Generator Then
+        isImporting = False
+        If rules(ruleKey).Generator Then
             LabelImportationStatus.Text = "Importing gradients..."
             ' Only generator folders hold the gradient files checked by IsPathValidMV and
             ' IsPathValidMZ.
-            GradientHandler.LoadMVMZGradients(Program.database, selectedRule, sourcePath)
+            GradientHandler.LoadMVMZGradients(Program.database, ruleKey, sourcePath)
         End If
         LabelImportationStatus.Text = "Importation completed."
         ' The database is saved, then reloaded, then organised, so the new resources are on disk
@@ -310,7 +323,7 @@ Public Class ImportMakerForm
         hasImported = True
         ' Only generator imports close the dialog automatically. A custom folder import leaves it
         ' open.
-        If rules(selectedRule).Generator Then
+        If rules(ruleKey).Generator Then
             CloseTimer.Start()
         End If
     End Sub
