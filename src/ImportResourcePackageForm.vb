@@ -63,7 +63,15 @@ Public Class ImportResourcePackageForm
 
         ' The load runs off the UI thread so the progress bar can repaint.
         Task.Run(Sub()
-                     Me.importedData = RXGE1Handler.LoadRXGE1(Me.packagePath, progress)
+                     Try
+                         Me.importedData = RXGE1Handler.LoadRXGE1(Me.packagePath, progress)
+                     Catch ex As Exception
+                         Me.Invoke(Sub()
+                                       MessageBox.Show(ex.Message, "Unable to load package", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                       PostImport()
+                                   End Sub)
+                         Return
+                     End Try
 
                      ' Panel setup touches controls, so it is marshalled back to the UI thread
                      ' after importedData is assigned.
@@ -83,7 +91,15 @@ Public Class ImportResourcePackageForm
                                                                    End Sub)
 
         Task.Run(Sub()
-                     Me.importedData = RXGE2Handler.LoadRXGE2(Me.packagePath, progress)
+                     Try
+                         Me.importedData = RXGE2Handler.LoadRXGE2(Me.packagePath, progress)
+                     Catch ex As Exception
+                         Me.Invoke(Sub()
+                                       MessageBox.Show(ex.Message, "Unable to load package", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                       PostImport()
+                                   End Sub)
+                         Return
+                     End Try
 
                      Me.Invoke(Sub()
                                    PostImportRXGE2()
