@@ -95,9 +95,10 @@ Public Class InitializationForm
         Logger.DebugStart($"InitializationForm.InitializeRMDatabase(makerVersion={makerVersion})", False)
         ' The database is replaced before the import window opens.
         database = DatabaseHandler.InitializeDatabaseForMaker(makerVersion)
-        Dim importWindow As New ImportMakerForm(makerVersion)
-        ' ShowDialog is modal, so this window closes only after the import window has been closed.
-        importWindow.ShowDialog()
+        Using importWindow As New ImportMakerForm(makerVersion)
+            ' ShowDialog is modal, so this window closes only after the import window has been closed.
+            importWindow.ShowDialog()
+        End Using
         Me.Close()
         Logger.DebugEnd($"InitializationForm.InitializeRMDatabase(makerVersion={makerVersion})", False)
     End Sub
