@@ -84,6 +84,7 @@ Public Class PreviewForm
         Else
             returnedImage = GetPreviewStandardImage()
             zoomedImage = GetPreviewZoomedImage(returnedImage)
+            returnedImage.Dispose()
             ' After a full refresh the cache is empty, so the new picture is always stored here.
             If Not zoomCache.ContainsKey(zoomLevel) Then zoomCache.Add(zoomLevel, zoomedImage)
         End If
@@ -93,7 +94,9 @@ Public Class PreviewForm
         Using g As Graphics = Graphics.FromImage(finalImage)
             g.DrawImage(zoomedImage, New Point(0, 0))
         End Using
+        Dim oldImage As Image = PreviewPictureBox.Image
         PreviewPictureBox.Image = finalImage
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         DebugEnd($"PreviewForm.RefreshPreview(zoomOnly={zoomOnly})", False)
     End Sub
 
@@ -124,16 +127,18 @@ Public Class PreviewForm
                 ' stays on top of it.
                 If kvp.Key = SelectedTemplateKey Then
                     If TileEdition Then
-                        Dim tileBackBrush As New SolidBrush(Color.FromArgb(192, 192, 192, 255))
+                        Using tileBackBrush As New SolidBrush(Color.FromArgb(192, 192, 192, 255))
                         Dim tileSize As RMXGEN_XY = database.Templates(kvp.Key).TileSize()
                         ' SelectedTile is 1-based. Tile (3,2) with 32x48 tiles gives an offset of
                         ' 64,48.
                         Dim tileXOffset As Integer = (SelectedTile.X - 1) * tileSize.X
                         Dim tileYOffset As Integer = (SelectedTile.Y - 1) * tileSize.Y
                         g.FillRectangle(tileBackBrush, New Rectangle(kvp.Value.ScreenLocation.X + tileXOffset, kvp.Value.ScreenLocation.Y + tileYOffset, tileSize.X, tileSize.Y))
+                        End Using
                     Else
-                        Dim backBrush As New SolidBrush(Color.FromArgb(128, 255, 192, 192))
+                        Using backBrush As New SolidBrush(Color.FromArgb(128, 255, 192, 192))
                         g.FillRectangle(backBrush, New Rectangle(kvp.Value.ScreenLocation.X, kvp.Value.ScreenLocation.Y, templatePicture.Width, templatePicture.Height))
+                        End Using
                     End If
                 End If
                 g.DrawImageUnscaled(templatePicture, kvp.Value.ScreenLocation.ToPoint())
@@ -146,8 +151,8 @@ Public Class PreviewForm
     Public Function GetPreviewZoomedImage(standardImage As Bitmap) As Bitmap
         DebugStart("PreviewForm.GetPreviewZoomedImage()", False)
         ' Int truncates. A width of 301 at 0.55 gives 165.
-        Dim targetWidth As Integer = Int(standardImage.Width * zoomLevel)
-        Dim targetHeight As Integer = Int(standardImage.Height * zoomLevel)
+        Dim targetWidth As Integer = Math.Max(1, Int(standardImage.Width * zoomLevel))
+        Dim targetHeight As Integer = Math.Max(1, Int(standardImage.Height * zoomLevel))
         Dim returnedImage As New Bitmap(targetWidth, targetHeight)
         Using g As Graphics = Graphics.FromImage(returnedImage)
             ' At 100 % the picture is copied without scaling, so it is not blurred by
@@ -165,7 +170,10 @@ Public Class PreviewForm
 
     Public Function GetPreviewCheckboardImage(width As Integer, height As Integer) As Bitmap
         DebugStart($"PreviewForm.GetPreviewCheckboardImage(width={width},height={height})", False)
-        If CheckerBoardNeedsRefreshing(width, height) Then checkerBoardPicture = ImageProcessor.CheckerBoard(width, height, Color.White, Color.LightGray, 16)
+        If CheckerBoardNeedsRefreshing(width, height) Then
+            If checkerBoardPicture IsNot Nothing Then checkerBoardPicture.Dispose()
+            checkerBoardPicture = ImageProcessor.CheckerBoard(width, height, Color.White, Color.LightGray, 16)
+        End If
         DebugEnd($"PreviewForm.GetPreviewCheckboardImage(width={width},height={height})", False)
         Return checkerBoardPicture
     End Function
@@ -239,11 +247,12 @@ Public Class PreviewForm
         Dim rmxgen_TemplateConfiguration As RMXGEN_TemplateConfiguration = CType(combo.Items(e.Index), RMXGEN_TemplateConfiguration)
         e.DrawBackground()
         Using foreBrush As SolidBrush = New SolidBrush(e.ForeColor)
-            Dim sf As StringFormat = New StringFormat()
+            Using sf As StringFormat = New StringFormat()
             sf.LineAlignment = StringAlignment.Center
             sf.Alignment = StringAlignment.Near
             e.Graphics.TextRenderingHint = TextRenderingHint.ClearTypeGridFit
             e.Graphics.DrawString(rmxgen_TemplateConfiguration.Name, e.Font, foreBrush, e.Bounds, sf)
+            End Using
         End Using
         e.DrawFocusRectangle()
     End Sub
