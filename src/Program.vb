@@ -22,6 +22,9 @@ Module Program
         ' logDirectory.
         CreateNewDirectory(logDirectory)
         CreateNewDirectory(dataDirectory)
+        If Not Directory.Exists(logDirectory) OrElse Not Directory.Exists(dataDirectory) Then
+            Return
+        End If
 
         Logger.ConfigureSerilog(logDirectory)
         Logger.DebugStart("Program.Main", False)
@@ -48,6 +51,8 @@ Module Program
             Logger.Err($"Exception initializing database: {ex.Message}")
             MessageBox.Show($"Exception initializing database: {ex.Message}", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Application.Exit()
+            Logger.CloseLog()
+            Return
         End Try
 
         ' Run the main form
