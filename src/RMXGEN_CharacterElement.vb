@@ -487,6 +487,7 @@ Public Class RMXGEN_CharacterElement : Implements ICloneable
                 Dim offsetStartX As Integer = CInt((resourceTemplate.Dimension.Width - singleFileLayerBMP.Width) / 2)
                 Dim offsetStartY As Integer = CInt((resourceTemplate.Dimension.Height - singleFileLayerBMP.Height) / 2)
                 g.DrawImageUnscaled(singleFileLayerBMP, offsetX + offsetStartX, offsetY + offsetStartY)
+                singleFileLayerBMP.Dispose()
             Next
         End Using
 
@@ -527,6 +528,7 @@ Public Class RMXGEN_CharacterElement : Implements ICloneable
         'If the bitmap has changes on offset tiles/tile rotation, need a different process to draw the parts
         If HasAnyTileChange(templateKey) Then
             Dim graphedImage As Bitmap = AlterLayerPictureTiles(templateKey, regularBmp)
+            regularBmp.Dispose()
             Logger.DebugEnd($"RMXGEN_CharacterElement({Resource.Name}).LayerPicture(templateKey={templateKey},file={file.Key})", False)
             Return graphedImage
         End If
@@ -589,16 +591,19 @@ Public Class RMXGEN_CharacterElement : Implements ICloneable
                     ' Each altered tile is drawn back at its own grid position, so neighbouring
                     ' tiles are not shifted.
                     g.DrawImage(tileBmp, New Point(x:=rect.X, y:=rect.Y))
+                    tileBmp.Dispose()
                 ElseIf hasOffsetChange Then
                     Dim tileBmp As Bitmap = AltereredTileOffset(
                             baseBmp:=regularBmp, tileRect:=rect,
                             offset:=TileOffsets(templateKey)(keyTxTy))
                     g.DrawImage(tileBmp, New Point(x:=rect.X, y:=rect.Y))
+                    tileBmp.Dispose()
                 ElseIf hasAngleChange Then
                     Dim tileBmp As Bitmap = AltereredTileRotation(
                             baseBmp:=regularBmp, tileRect:=rect,
                             angle:=TileRotation(templateKey)(keyTxTy))
                     g.DrawImage(tileBmp, New Point(x:=rect.X, y:=rect.Y))
+                    tileBmp.Dispose()
                 Else
                     'Draw on the finalMap directly that part (unchanged)
                     g.DrawImage(regularBmp, rect, rect, GraphicsUnit.Pixel)
@@ -659,6 +664,8 @@ Public Class RMXGEN_CharacterElement : Implements ICloneable
         Using g As Graphics = Graphics.FromImage(altBmp2)
             g.DrawImage(altBmp1, New Point(x:=offset.X, y:=offset.Y))
         End Using
+        altBmp1.Dispose()
+        bmp.Dispose()
 
         Logger.DebugEnd($"RMXGEN_CharacterElement({Resource.Name}).AltereredTileOffsetRotation(tileRect={tileRect.X},{tileRect.Y},{tileRect.Width},{tileRect.Height}, offset={offset.X},{offset.Y}, angle={angle})", False)
         Return altBmp2
@@ -674,9 +681,9 @@ Public Class RMXGEN_CharacterElement : Implements ICloneable
         'Each images must be composed from the first to last.
         Dim lstFileSortedList As List(Of Integer) = file.Value.FileModeFiles.Keys.ToList()
         lstFileSortedList.Sort()
-        ' Keys are sorted ascending and then reversed, so files are painted from the highest key
-        ' down. The smallest key is drawn last and ends on top. For example, keys {0, 2, 5} are
-        ' painted in the order 5, 2, 0.
+        ' Keys are sorted ascending, and a reversed copy is used for loading. Files are painted
+        ' from the lowest key up, so the highest key is drawn last and ends on top. For example,
+        ' keys {0, 2, 5} are painted in the order 0, 2, 5.
         Dim lstFileReversedSortedList As List(Of Integer) = lstFileSortedList.AsEnumerable.Reverse.ToList
 
         ''Load the image first, so that we know the size of the biggest image
@@ -703,7 +710,7 @@ Public Class RMXGEN_CharacterElement : Implements ICloneable
         ''NOT TO FORGET : the default image is the lowest element, then all increasing order is applied upon (the highest layer is at the end on top)
         Dim retourBMP As New Bitmap(biggerWidth, biggerHeight)
         Using g As Graphics = Graphics.FromImage(retourBMP)
-            For Each sqnc In lstFileReversedSortedList
+            For Each sqnc In lstFileSortedList
                 Dim dataFile As RMXGEN_OrganizedResourceFile = file.Value.FileModeFiles(sqnc)
                 Dim bmpLoaded As Bitmap = ColorPicturesWithFile(images(sqnc), dataFile)
 
@@ -720,6 +727,8 @@ Public Class RMXGEN_CharacterElement : Implements ICloneable
                 End If
 
                 g.DrawImage(bmpLoaded, New Point(starX, starY))
+                bmpLoaded.Dispose()
+                images(sqnc).Dispose()
             Next
         End Using
 
@@ -780,6 +789,8 @@ Public Class RMXGEN_CharacterElement : Implements ICloneable
         If file.Value.MaskModeMaskFile IsNot Nothing Then
             Dim maskBmp As Bitmap = ImageProcessor.LoadImage(file.Value.MaskModeMaskFile.FilePath)
             Dim coloredBmp As Bitmap = ColorPicturesWithMask(regularBmp, maskBmp, file.Value)
+            If coloredBmp IsNot regularBmp Then regularBmp.Dispose()
+            If coloredBmp IsNot maskBmp Then maskBmp.Dispose()
 
             Logger.DebugEnd($"RMXGEN_CharacterElement({Resource.Name}).LayerPictureFromMask(templateKey={templateKey},file={file.Key})", False)
             Return coloredBmp
