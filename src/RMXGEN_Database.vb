@@ -339,11 +339,19 @@ Public Class RMXGEN_Database
     Public Sub RegenerateGradientIcons()
         ' Both dictionaries are rebuilt from scratch, so icons for removed or renamed gradients
         ' drop out. Each icon is keyed by the gradient's dictionary key.
+        DisposeIcons(GeneratedBorderlessGradientIcons16)
+        DisposeIcons(GeneratedBorderedGradientIcons24)
         GeneratedBorderlessGradientIcons16 = New Dictionary(Of String, Bitmap)
         GeneratedBorderedGradientIcons24 = New Dictionary(Of String, Bitmap)
         For Each kv In Gradients
             GeneratedBorderlessGradientIcons16.Add(kv.Key, kv.Value.Icon(16, False))
             GeneratedBorderedGradientIcons24.Add(kv.Key, kv.Value.Icon(24, True))
+        Next
+    End Sub
+    Private Shared Sub DisposeIcons(icons As Dictionary(Of String, Bitmap))
+        If icons Is Nothing Then Return
+        For Each bmp In icons.Values
+            bmp?.Dispose()
         Next
     End Sub
     Public Function GetRandomGradientAmongstCategories(gradientCategories As List(Of String)) As String
