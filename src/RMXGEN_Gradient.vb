@@ -207,7 +207,7 @@ Public Class RMXGEN_Gradient
         hash = (hash * 23 + If(Category?.GetHashCode(), 0)) And &H7FFFFFFFL
         hash = (hash * 23 + If(Name?.GetHashCode(), 0)) And &H7FFFFFFFL
         hash = (hash * 23 + Type.GetHashCode()) And &H7FFFFFFFL
-        For Each item In Data
+        For Each item In Data.OrderBy(Function(pair) pair.Key)
             hash = (hash * 23 + item.Key.GetHashCode()) And &H7FFFFFFFL
             hash = (hash * 23 + item.Value.GetHashCode()) And &H7FFFFFFFL
         Next
@@ -327,7 +327,9 @@ Public Class RMXGEN_Gradient
         Using gfx = Graphics.FromImage(gradientIcon)
             For i = 0 To 255
                 ' Each gradient index becomes one 1-pixel-wide column.
-                gfx.FillRectangle(New SolidBrush(allColors(i).ToColor()), i, 0, 1, trueSize)
+                Using brush As New SolidBrush(allColors(i).ToColor())
+                    gfx.FillRectangle(brush, i, 0, 1, trueSize)
+                End Using
             Next
         End Using
 
@@ -336,12 +338,13 @@ Public Class RMXGEN_Gradient
         Using gfx = Graphics.FromImage(stretchedGradientIcon)
             gfx.InterpolationMode = Drawing2D.InterpolationMode.NearestNeighbor
             ' Nearest-neighbor scaling from 256 to 64 columns keeps about one source column in
-            ' four. Only the top 22 rows are copied, whatever trueSize is.
+            ' four. All trueSize rows are copied.
             gfx.DrawImage(gradientIcon,
-                          New Rectangle(0, 0, 64, 22),
-                          New Rectangle(0, 0, 256, 22),
+                          New Rectangle(0, 0, 64, trueSize),
+                          New Rectangle(0, 0, 256, trueSize),
                           GraphicsUnit.Pixel)
         End Using
+        gradientIcon.Dispose()
 
         'Draw an N by N pixel icon using the 64 pixel wide image.
         Dim gradientIconWithBack As New Bitmap(size, size)
@@ -368,6 +371,7 @@ Public Class RMXGEN_Gradient
             End If
 
         End Using
+        stretchedGradientIcon.Dispose()
         Return gradientIconWithBack
     End Function
 
