@@ -158,7 +158,7 @@ Module RXGE2Handler
                         b_name = $"{new_b_prev}_Copy{contadorB}"
                     End While
                     r_resource.Files.TryAdd(b_name, New RMXGEN_ResourceFile() With {
-                        .IsMaskFile = CBool(False),
+                        .IsMaskFile = b_maskfile,
                         .MaskID = b_maskid,
                         .Name = b_name,
                         .Layer = b_layer,
