@@ -29,6 +29,7 @@ Public Class RXGEPackage
         Me.Version = version
         Templates = New Dictionary(Of String, RMXGEN_Template)
         TemplateConfigurations = New Dictionary(Of String, RMXGEN_TemplateConfiguration)
+        Parts = New Dictionary(Of String, RMXGEN_Parts)
         MaskColors = New Dictionary(Of String, RMXGEN_MaskColor)
         Resources = New Dictionary(Of String, RMXGEN_Resource)
         ResourceIcons = New Dictionary(Of String, ImageData)
