@@ -613,7 +613,7 @@ Public Class RandomizationRulesForm
 
     ''' <summary>
     ''' Both category controls are set to the selected part's category while the list box is
-    ''' guarded. A category not found among the names gives -1 and clears the selection.
+    ''' guarded. A category not found among the keys gives -1 and clears the selection.
     ''' </summary>
     Private Sub SelectPartCategory()
         Logger.DebugStart("RandomizationRulesForm.SelectPartCategory()")
@@ -626,7 +626,8 @@ Public Class RandomizationRulesForm
                 PartEditComboBox.SelectedIndex = 0
                 CategoryListBox.SelectedIndex = 0
             Else
-                Dim fieldIndex As Integer = CategoryListBox.Items.IndexOf(myRandomizer.PartCategories(editedPart))
+                Dim keyIndex As Integer = categoryKeyList.IndexOf(myRandomizer.PartCategories(editedPart))
+                Dim fieldIndex As Integer = If(keyIndex >= 0, keyIndex + 1, -1)
                 PartEditComboBox.SelectedIndex = fieldIndex
                 CategoryListBox.SelectedIndex = fieldIndex
             End If
@@ -657,6 +658,7 @@ Public Class RandomizationRulesForm
             Logger.Debug($"Selected file: {setOpenFileDialog.FileName}")
             myRandomizer.CharacterSetPath = setOpenFileDialog.FileName
             LoadSetFile(False, True)
+            hasAnythingChanged = True
         End If
         Logger.DebugEndHandler("RandomizationRulesForm.LoadSetButton_Click()")
     End Sub
@@ -727,8 +729,10 @@ Public Class RandomizationRulesForm
                         SetPartsListView.EndUpdate()
                         SetPartsListView.Tag = Nothing
                     Else
-                        ' This should be picked on the live handling, normally.
-                        MessageBox.Show("The selected file is not a valid set file. Please select a true RXGS3 file.", "Invalid file", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                        If Not (ignoreErrors) Then
+                            ' This should be picked on the live handling, normally.
+                            MessageBox.Show("The selected file is not a valid set file. Please select a true RXGS3 file.", "Invalid file", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                        End If
                     End If
                 Catch ex As Exception
                     If Not (ignoreErrors) Then
