@@ -429,16 +429,17 @@ Class ResourceHandler
                                                                           ProcessAndCopyFileAsync(file)
                                                                           ' Interlocked keeps the count exact when tasks
                                                                           ' finish at the same moment.
-                                                                          Interlocked.Increment(filesProcessed)
+                                                                          Dim done As Integer = Interlocked.Increment(filesProcessed)
                                                                           ' This is floating division before CInt. For
                                                                           ' example, 37 of 200 gives 18.5, which rounds to
                                                                           ' even as 18. With no files no task runs, so
                                                                           ' totalFiles is never 0 here.
-                                                                          CType(progress, IProgress(Of Integer)).Report(CInt((filesProcessed / totalFiles) * 100))
+                                                                          CType(progress, IProgress(Of Integer)).Report(CInt((done / totalFiles) * 100))
                                                                       End Sub)).ToArray()
 
         ' Await all tasks to complete
         Await Task.WhenAll(tasks)
+        If totalFiles > 0 Then CType(progress, IProgress(Of Integer)).Report(100)
 
     End Function
 
