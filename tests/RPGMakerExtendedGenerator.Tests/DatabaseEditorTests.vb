@@ -283,6 +283,7 @@ Public Class DatabaseEditorTests
                     f.WarningButton.PerformClick()
                     Dim list = Application.OpenForms.OfType(Of DatabaseWarningsForm)().Single()
                     shownWarnings.AddRange(list.WarningsListView.Items.Cast(Of ListViewItem)().Select(Function(i) i.SubItems(1).Text))
+                    list.Close() ' Mono leaves an owned window open when its owner closes
                     f.ButtonCancel.PerformClick()
                 End Sub)
             Run(Sub() main.MaskColorsToolStripMenuItem.PerformClick())
