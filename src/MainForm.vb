@@ -205,6 +205,7 @@ Public Class MainForm
         If MainFormManager.SelectedTemplateConfigurationIndex < 0 Then Return
         Dim exportPicturesForm As New ExportPicturesForm(MainFormManager.SelectedConfigurationKey())
         exportPicturesForm.ShowDialog(Me)
+        exportPicturesForm.Dispose()
     End Sub
 
     Private Sub ExitToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ExitToolStripMenuItem.Click
@@ -230,6 +231,7 @@ Public Class MainForm
     Private Sub RandomizationRulesToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles RandomizationRulesToolStripMenuItem.Click
         Dim form As New RandomizationRulesForm()
         form.ShowDialog(Me)
+        form.Dispose()
     End Sub
 
 #End Region
@@ -239,41 +241,49 @@ Public Class MainForm
     Private Sub CategoriesToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles CategoriesToolStripMenuItem.Click
         Dim form As New DatabaseCategoriesForm()
         form.ShowDialog(Me)
+        form.Dispose()
     End Sub
 
     Private Sub ResourcesToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ResourcesToolStripMenuItem.Click
         Dim form As New DatabaseResourcesForm()
         form.ShowDialog(Me)
+        form.Dispose()
     End Sub
 
     Private Sub TemplatesToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles TemplatesToolStripMenuItem.Click
         Dim form As New DatabaseTemplatesForm()
         form.ShowDialog(Me)
+        form.Dispose()
     End Sub
 
     Private Sub GradientsToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles GradientsToolStripMenuItem.Click
         Dim form As New DatabaseGradientsForm(True)
         form.ShowDialog(Me)
+        form.Dispose()
     End Sub
 
     Private Sub MaskColorsToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles MaskColorsToolStripMenuItem.Click
         Dim form As New DatabaseMaskColorsForm()
         form.ShowDialog(Me)
+        form.Dispose()
     End Sub
 
     Private Sub ImportMakerToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ImportMakerToolStripMenuItem.Click
         Dim form As New ImportMakerForm("folder")
         form.ShowDialog(Me)
+        form.Dispose()
     End Sub
 
     Private Sub ChangelogToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ChangelogToolStripMenuItem.Click
         Dim form As New ChangelogForm()
         form.ShowDialog(Me)
+        form.Dispose()
     End Sub
 
     Private Sub AboutToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles AboutToolStripMenuItem.Click
         Dim form As New AboutForm()
         form.ShowDialog(Me)
+        form.Dispose()
     End Sub
 
 #End Region
