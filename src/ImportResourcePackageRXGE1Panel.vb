@@ -121,8 +121,8 @@ Public Class ImportResourcePackageRXGE1Panel
             End If
             'Create color image
             Dim colorPreview As Bitmap = New Bitmap(16, 16)
-            Using graph As Graphics = Graphics.FromImage(colorPreview)
-                graph.FillRectangle(New SolidBrush(importedMaskColor.Color.ToColor), New Rectangle(0, 0, 16, 16))
+            Using graph As Graphics = Graphics.FromImage(colorPreview), brush As New SolidBrush(importedMaskColor.Color.ToColor)
+                graph.FillRectangle(brush, New Rectangle(0, 0, 16, 16))
             End Using
             ' The image key is the mask key, which keeps previews unique per mask color.
             Me.ColorImageList.Images.Add(key, colorPreview)
