@@ -124,6 +124,22 @@ Public Class CharacterBuildingTests
     End Sub
 
     <Fact>
+    Public Sub NumberedFilesOfALayerArePaintedFromTheLowestUp()
+        NewWorkingFolder()
+        WriteFullDatabase()
+        Dim form = StartMainForm()
+        Try
+            DressCharacterInRed()
+            CharacterHandler.CurrentCharacter().Elements(0).MaskColors("EYES") = "Blue"
+            ' On "walk", file 1 (HAIR, red) and file 2 (EYES, blue) cover the same square.
+            Dim centre = New RMXGEN_CharacterPreview(CharacterHandler.CurrentCharacter()).TemplatePicture("walk").GetPixel(24, 24)
+            Assert.True(centre.B > centre.R, $"File 1 is drawn over file 2: {centre}")
+        Finally
+            CloseMainForm(form)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub OffsetButtonMovesTheDrawing()
         Dim form = StartOnSample()
         Try

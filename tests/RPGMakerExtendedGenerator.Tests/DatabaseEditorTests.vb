@@ -99,6 +99,29 @@ Public Class DatabaseEditorTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub OtherStaysFixedAfterTheGradientCategoryAboveItIsRemoved()
+        NewWorkingFolder()
+        WriteFullDatabase()
+        Dim main = StartMainForm()
+        Try
+            Dim otherRenamable = True
+            WhenShown(Of DatabaseGradientsForm)(
+                Sub(f)
+                    SelectOnly(f.CategoryListView, 0)
+                    f.RemoveCategoryButton.PerformClick()
+                    SelectOnly(f.CategoryListView, 0)
+                    otherRenamable = f.RenameCategoryButton.Enabled
+                    f.ButtonCancel.PerformClick()
+                End Sub)
+            Run(Sub() main.GradientsToolStripMenuItem.PerformClick())
+
+            Assert.False(otherRenamable, "Other, now the only row, can be renamed.")
+        Finally
+            CloseMainForm(main)
+        End Try
+    End Sub
+
     ''' <summary>
     ''' The gradient keys shown in the main window's colour panel.
     ''' </summary>
@@ -303,6 +326,7 @@ Public Class DatabaseEditorTests
         DrawPicture(picture, 48, 48, Color.Green, Color.Transparent)
         Dim main = StartMainForm()
         Try
+            Dim maskColourItemOn = False
             WhenShown(Of DatabaseResourcesForm)(
                 Sub(f)
                     f.NewResourceButton.PerformClick()
@@ -319,6 +343,7 @@ Public Class DatabaseEditorTests
                     CallPrivate(f, "FileEditTextBox_Leave", f.FileEditTextBox, EventArgs.Empty)
                     CallPrivate(f, "PreviewPanel_DragDrop", f.PreviewPanel, New DragEventArgs(New DataObject(DataFormats.FileDrop, {picture}), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
                     Pump()
+                    maskColourItemOn = f.EditFileMaskColorToolStripMenuItem.Enabled
                     f.FilterNewCheckBox.Checked = False
                     SelectOnly(f.ResourcesListView, 0)
                     Pump()
@@ -333,6 +358,7 @@ Public Class DatabaseEditorTests
             Run(Sub() main.ResourcesToolStripMenuItem.PerformClick())
 
             Assert.Empty(Messages)
+            Assert.True(maskColourItemOn, "The mask colour item is off for a file of a mask-coloured template.")
             Dim resources = LoadData(Of Dictionary(Of String, RMXGEN_Resource))("resource.json")
             Assert.Equal({"NewResource1", "hair02", "hat01"}, resources.Keys.OrderBy(Function(k) k, StringComparer.Ordinal))
             Assert.Equal("NewResource1", resources("NewResource1").Files("f1m").Name)

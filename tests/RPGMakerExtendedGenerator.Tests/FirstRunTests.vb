@@ -112,16 +112,11 @@ Public Class FirstRunTests
 #Region "Helpers"
 
     ''' <summary>
-    ''' A new working folder holding the built defaults/, the database the choice gives, as
-    ''' InitializationForm makes it, and the path of an empty generator folder beside it.
+    ''' A new working folder (the defaults are read beside the program), the database the choice
+    ''' gives, as InitializationForm makes it, and the path of an empty generator folder beside it.
     ''' </summary>
     Private Shared Function StartFirstRun(maker As String) As String
         Dim folder = NewWorkingFolder()
-        Dim builtDefaults = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "defaults", maker)
-        Directory.CreateDirectory(Path.Combine("defaults", maker))
-        For Each file In Directory.GetFiles(builtDefaults)
-            IO.File.Copy(file, Path.Combine("defaults", maker, Path.GetFileName(file)))
-        Next
         Program.database = New RMXGEN_Database()
         Program.database = DatabaseHandler.InitializeDatabaseForMaker(maker)
         Return Path.Combine(folder, "generator")
