@@ -415,6 +415,24 @@ Public Class ImportTests
             ImportShowing(Sub() MainFormManager.ImportCharacterRXGC1(old))
             Dim messages = ImportPackage(WriteText("text.rxge", "Just a text file"), Sub(f) Assert.Empty(f.RXGEPanel.Controls))
             Assert.Equal({"Error while reading RXGE1"}, messages)
+            Dim cut = Path.GetFullPath("cut.rxge")
+            Using w As New BinaryWriter(IO.File.Create(cut))
+                w.Write(UInt32.MaxValue) : w.Write("RXGE") : w.Write(UInt32.MaxValue) : w.Write("1.00") : w.Write(1)
+            End Using
+            Dim titles As New List(Of String)
+            Using package As New ImportResourcePackageForm(cut)
+                Answering(Sub(f)
+                              If f IsNot package AndAlso Not titles.Contains(f.Text) Then
+                                  titles.Add(f.Text)
+                                  f.BeginInvoke(New MethodInvoker(AddressOf f.Close))
+                              End If
+                          End Sub, Sub()
+                                       package.Show(form)
+                                       Pump(1000)
+                                   End Sub)
+                Assert.True(package.Enabled, "The window stays locked after the reader failed.")
+            End Using
+            Assert.Equal({"Unable to load package"}, titles)
 
             Assert.Same(current, CharacterHandler.CurrentCharacter())
             Assert.Equal({"MV_Male_Body_p01"}, ListedElements())
