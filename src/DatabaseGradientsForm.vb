@@ -1622,9 +1622,9 @@ Public Class DatabaseGradientsForm
             If sizeOk Then
                 Dim myNewGradient As List(Of RMXGEN_Gradient) = GradientHandler.LoadGradientFile(filePath)
 
-                Dim sb As New DatabaseGradientImportForm(IO.Path.GetFileNameWithoutExtension(filePath), myGradients, myNewGradient)
+                Dim importForm As New DatabaseGradientImportForm(IO.Path.GetFileNameWithoutExtension(filePath), myGradients, myNewGradient)
 
-                sb.ShowDialog(Parent)
+                importForm.ShowDialog(Parent)
 
                 ' Set once the import form closes, whatever the user chose there.
                 Me.hasAnythingChanged = True
@@ -1646,9 +1646,9 @@ Public Class DatabaseGradientsForm
     Private Sub ImportGradientsRXGG3(filePath As String)
         Try
             Dim myNewGradient As List(Of RMXGEN_Gradient) = GradientHandler.LoadRXGG3File(filePath)
-            Dim sb As New DatabaseGradientImportForm("", myGradients, myNewGradient)
+            Dim importForm As New DatabaseGradientImportForm("", myGradients, myNewGradient)
 
-            sb.ShowDialog(Parent)
+            importForm.ShowDialog(Parent)
 
             Me.hasAnythingChanged = True
 
@@ -1662,9 +1662,9 @@ Public Class DatabaseGradientsForm
     Private Sub ImportGradientsRXGG2(filePath As String)
         Try
             Dim myNewGradient As List(Of RMXGEN_Gradient) = GradientHandler.LoadRXGG2File(filePath)
-            Dim sb As New DatabaseGradientImportForm("", myGradients, myNewGradient)
+            Dim importForm As New DatabaseGradientImportForm("", myGradients, myNewGradient)
 
-            sb.ShowDialog(Parent)
+            importForm.ShowDialog(Parent)
 
             Me.hasAnythingChanged = True
 
