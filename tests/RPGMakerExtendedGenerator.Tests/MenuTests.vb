@@ -1,5 +1,5 @@
 ''' <summary>
-''' The main window's menus (issue 3), through the real MainForm and MainFormManager on the sample
+''' The main window's menus, through the real MainForm and MainFormManager on the sample
 ''' database. The file dialogs are skipped by calling what the items call once a path is chosen.
 ''' </summary>
 Public Class MenuTests
