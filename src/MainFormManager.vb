@@ -330,8 +330,8 @@ Public Module MainFormManager
         ' The warnings dialog opens only after the form is re-enabled and is modal to MainForm. An
         ' empty list shows nothing.
         If warnings.Count > 0 Then
-            Dim _ow As New OpenWarning(warnings)
-            _ow.ShowDialog(owner:=MainForm)
+            Dim warningForm As New OpenWarning(warnings)
+            warningForm.ShowDialog(owner:=MainForm)
         End If
 
         Logger.DebugEnd("MainFormManager.PreOpenAddCharacter()", False)
@@ -562,8 +562,8 @@ Public Module MainFormManager
             ' own order.
             Dim warnings As List(Of String) = loadedData.warnings.ToList()
             warnings.Sort()
-            Dim _ow As New OpenWarning(warnings)
-            _ow.ShowDialog(owner:=MainForm)
+            Dim warningForm As New OpenWarning(warnings)
+            warningForm.ShowDialog(owner:=MainForm)
         End If
 
         Logger.DebugEnd("MainFormManager.ImportDatabaseRXGD3()", False)
