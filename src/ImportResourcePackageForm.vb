@@ -66,10 +66,7 @@ Public Class ImportResourcePackageForm
                      Try
                          Me.importedData = RXGE1Handler.LoadRXGE1(Me.packagePath, progress)
                      Catch ex As Exception
-                         Me.Invoke(Sub()
-                                       MessageBox.Show(ex.Message, "Unable to load package", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                                       PostImport()
-                                   End Sub)
+                         Me.Invoke(Sub() PostFailedImport(ex))
                          Return
                      End Try
 
@@ -94,10 +91,7 @@ Public Class ImportResourcePackageForm
                      Try
                          Me.importedData = RXGE2Handler.LoadRXGE2(Me.packagePath, progress)
                      Catch ex As Exception
-                         Me.Invoke(Sub()
-                                       MessageBox.Show(ex.Message, "Unable to load package", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                                       PostImport()
-                                   End Sub)
+                         Me.Invoke(Sub() PostFailedImport(ex))
                          Return
                      End Try
 
@@ -119,6 +113,14 @@ Public Class ImportResourcePackageForm
         Me.Text = "RPG Maker Extended Generator - Import resource package"
         Me.LoadingLabel.Text = Me.packagePath
         Me.Enabled = True
+    End Sub
+
+    ''' <summary>
+    ''' A reader that threw: its message is shown, then the window is unlocked with no package.
+    ''' </summary>
+    Private Sub PostFailedImport(ex As Exception)
+        MessageBox.Show(ex.Message, "Unable to load package", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        PostImport()
     End Sub
 
     Private Sub PostImportRXGE1()
