@@ -82,17 +82,14 @@ Public Class DatabaseGradientGeneratedForm
         Logger.DebugStart($"RefreshGradient.New(refreshGradientPicture={refreshGradientPicture})", False)
         ' True rebuilds the color array and picture from temporaryGradient and refreshes the
         ' parent preview. False only reassigns the image, for changes that affect markers alone.
+        Dim oldPicture As Bitmap = currentPicture
         If refreshGradientPicture Then
             currentColorArray = temporaryGradient.ColorArray()
-            Dim oldPicture As Bitmap = currentPicture
             currentPicture = temporaryGradient.Picture(35)
-            GradientPictureBox.Image = currentPicture
-            If oldPicture IsNot Nothing AndAlso oldPicture IsNot currentPicture Then
-                oldPicture.Dispose()
-            End If
             parentGradientForm.RefreshPreview()
         End If
         GradientPictureBox.Image = currentPicture
+        If oldPicture IsNot currentPicture Then oldPicture.Dispose()
         Logger.DebugEnd($"RefreshGradient.New(refreshGradientPicture={refreshGradientPicture})", False)
     End Sub
 
