@@ -375,7 +375,6 @@ Public Class DatabaseMaskColorsForm
                 graphic.FillRectangle(brush, New Rectangle(0, 0, 16, 16))
             End Using
             ColorImageList.Images.Add(newItemKey, colorBit)
-            MaskColorListView.Items(itemIndex).ImageKey = newItemKey
             For rowIndex As Integer = 0 To maskColorsKeyList.Count - 1
                 MaskColorListView.Items(rowIndex).ImageKey = maskColorsKeyList(rowIndex)
             Next
