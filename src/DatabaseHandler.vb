@@ -61,10 +61,10 @@ Module DatabaseHandler
     End Function
 
     ''' <summary>
-    ''' Four outcomes. A complete store with version 1 is loaded. An unknown version gives a fresh
-    ''' database and leaves the files on disk untouched. A failed load gives a fresh database that
-    ''' is saved over every file. A missing file also gives a fresh database that is saved. The read
-    ''' of info.json sits outside the Try, so its failures reach the caller.
+    ''' Four outcomes. A complete store with version 1 is loaded. An unknown version or a failed
+    ''' load gives a fresh database and leaves the files on disk untouched. A missing file gives a
+    ''' fresh database that is saved. The read of info.json sits outside the Try, so its failures
+    ''' reach the caller.
     ''' </summary>
     Public Function LoadDatabase() As RMXGEN_Database
         Log.Information("Loading Database.")
@@ -87,10 +87,9 @@ Module DatabaseHandler
             Catch ex As Exception
                 Log.Error($"Exception: {ex.Message}")
                 MessageBox.Show($"Exception: {ex.Message}", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                ' As for an unknown version, this result is not saved, so the files that failed to
+                ' load survive until the next SaveDatabase.
                 newDatabase = New RMXGEN_Database()
-                ' Saving replaces all ten files, resource.json included, so the data that failed
-                ' to load is lost.
-                SaveDatabase(newDatabase)
             End Try
         Else
             Log.Warning($"Incomplete data files. Resetting database.")

@@ -18,4 +18,22 @@ Public Class MainFormTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub StartOnAStoreWithAnUnreadableFileShowsTheErrorAndLeavesTheFiles()
+        NewWorkingFolder()
+        WriteFullDatabase()
+        File.WriteAllText(Path.Combine("data", "gradient.json"), "{")
+        Dim resources = File.ReadAllText(Path.Combine("data", "resource.json"))
+        Dim form As MainForm = Nothing
+        Try
+            Run(Sub() form = StartMainForm())
+
+            Assert.StartsWith("Exception: ", Messages.Single())
+            Assert.Equal("{", File.ReadAllText(Path.Combine("data", "gradient.json")))
+            Assert.Equal(resources, File.ReadAllText(Path.Combine("data", "resource.json")))
+        Finally
+            CloseMainForm(form)
+        End Try
+    End Sub
+
 End Class
