@@ -732,7 +732,7 @@ Public Class DatabaseMaskColorsForm
                 Logger.DebugStartHandler($"DatabaseMaskColorsForm.MaskColorListView_SelectedIndexChanged(index=Nothing)", debugMaskColorListViewProgrammatic)
             End If
         End If
-        lastSelectedMaskColorIndex = MaskColorListView.SelectedIndices(0)
+        lastSelectedMaskColorIndex = If(hasSelectedItem, MaskColorListView.SelectedIndices(0), -1)
         ' Enabling and disabling controls
         RenameMaskKeyToolStripMenuItem.Enabled = hasSelectedItem
         RenameMaskToolStripMenuItem.Enabled = hasSelectedItem
