@@ -90,6 +90,9 @@ Public Class ExportPicturesForm
 
     Public Sub SetupTemplates()
         TemplatesListBox.BeginUpdate()
+        ' Mono's Items.Clear raises no SelectedIndexChanged, so the selection is cleared first and
+        ' the handler forgets the previous configuration's template.
+        TemplatesListBox.ClearSelected()
         TemplatesListBox.Items.Clear()
         ' Changing the configuration discards every loaded background and tile choice, because
         ' they depend on its sheet layout.
@@ -141,7 +144,7 @@ Public Class ExportPicturesForm
         Else
             selectedTemplateKey = Nothing
         End If
-        RemovePictureButton.Enabled = backgroundPictures(selectedTemplateKey) IsNot Nothing
+        RemovePictureButton.Enabled = selectedTemplateKey IsNot Nothing AndAlso backgroundPictures(selectedTemplateKey) IsNot Nothing
         ' The checkerboard is rebuilt because another template can have a different tile size and
         ' grid.
         RefreshPicture(True)
@@ -285,6 +288,7 @@ Public Class ExportPicturesForm
     End Sub
 
     Private Sub LoadPictureButton_Click(sender As Object, e As EventArgs) Handles LoadPictureButton.Click
+        If selectedTemplateKey Is Nothing Then Return
         Dim ofd As OpenFileDialog = New OpenFileDialog With {
             .CheckFileExists = True,
             .CheckPathExists = True,
@@ -342,7 +346,7 @@ Public Class ExportPicturesForm
     End Sub
 
     Private Sub ExportPanel_DragDrop(sender As Object, e As DragEventArgs) Handles ExportPanel.DragDrop
-        If e.Data.GetDataPresent(DataFormats.FileDrop) Then
+        If selectedTemplateKey IsNot Nothing AndAlso e.Data.GetDataPresent(DataFormats.FileDrop) Then
             Dim fileNames As String() = DirectCast(e.Data.GetData(DataFormats.FileDrop), String())
             ' Only the first dropped file is used.
             If fileNames.Length > 0 Then
@@ -370,6 +374,7 @@ Public Class ExportPicturesForm
     End Sub
 
     Private Sub ExportPictureBox_MouseClick(sender As Object, e As MouseEventArgs) Handles ExportPictureBox.MouseClick
+        If selectedTemplateKey Is Nothing Then Return
         Dim template As RMXGEN_Template = database.Templates(selectedTemplateKey)
         ' Int floors the division. For example, a click at x=100 on 48-pixel tiles gives 2.08,
         ' then 2, plus 1 for tile 3.
@@ -383,6 +388,7 @@ Public Class ExportPicturesForm
     End Sub
 
     Private Sub SavePictureButton_Click(sender As Object, e As EventArgs) Handles SavePictureButton.Click
+        If selectedTemplateKey Is Nothing Then Return
         Dim initialDirectory As String = ""
         Dim initialFilename As String = ""
         ' With a background loaded, the dialog points at that file, so overwriting it is the

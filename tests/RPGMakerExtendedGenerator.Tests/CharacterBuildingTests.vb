@@ -265,6 +265,7 @@ Public Class CharacterBuildingTests
             Pump()
             AddSelectedResource()
             ChooseGradient("Peach")
+            database.AddTemplateConfiguration("empty", "Empty sheet", "")
             export.Show(form)
             Pump(100)
 
@@ -278,6 +279,15 @@ Public Class CharacterBuildingTests
                 Assert.Equal(database.Gradients("Peach").ColorTrueArray()(255 - Grey.R).ToColor().ToArgb(), sheet.GetPixel(MaskPoint.X, MaskPoint.Y).ToArgb())
                 Assert.Equal(0, sheet.GetPixel(32 + MaskPoint.X, MaskPoint.Y).A)
             End Using
+
+            ' A configuration without templates leaves none selected: a click on the empty
+            ' picture, Save, Load and a dropped picture do nothing.
+            export.TemplateConfigurationComboBox.SelectedIndex = 2
+            RaiseMouse(export.ExportPictureBox, "OnMouseClick", 10, 10)
+            export.SavePictureButton.PerformClick()
+            Run(Sub() export.LoadPictureButton.PerformClick())
+            CallPrivate(export, "ExportPanel_DragDrop", export.ExportPanel, New DragEventArgs(New DataObject(DataFormats.FileDrop, {picturePath}), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+            Assert.Null(export.ExportPictureBox.Image)
         Finally
             export.Dispose()
             CloseMainForm(form)
