@@ -81,15 +81,16 @@ Partial Public Class DatabaseResourcesForm
                 item.SubItems(5).ForeColor = SystemColors.GrayText
             End If
 
-            ' A file with pending edits is judged by its in-memory picture, any other file by its
-            ' path on disk. The warning cell is only added when the picture is missing, so such
-            ' rows have a seventh subitem.
+            ' A file with pending edits is judged by its in-memory picture, else, as any other
+            ' file, by its path on disk, which stays under the original keys until saved. The
+            ' warning cell is only added when the picture is missing, so such rows have a seventh
+            ' subitem.
             If editedResources.ContainsKey(resourceKey) AndAlso editedResources(resourceKey).EditedFiles.ContainsKey(kvp.Key) Then
-                If editedResources(resourceKey).EditedFiles(kvp.Key).NewPicture Is Nothing Then
+                If editedResources(resourceKey).EditedFiles(kvp.Key).NewPicture Is Nothing AndAlso Not IO.File.Exists(GetEditedResourceFilePath(editedResources(resourceKey).OriginalKey, editedResources(resourceKey).EditedFiles(kvp.Key).OriginalKey)) Then
                     item.SubItems.Add("/!\ No picture.")
                 End If
             Else
-                Dim filepath As String = myResources(resourceKey).Files(kvp.Key).FullFilePath(kvp.Key)
+                Dim filepath As String = GetEditedResourceFilePath(If(editedResources.ContainsKey(resourceKey), editedResources(resourceKey).OriginalKey, resourceKey), kvp.Key)
                 If Not IO.File.Exists(filepath) Then
                     item.SubItems.Add("/!\ No picture.")
                 End If

@@ -327,6 +327,7 @@ Public Class DatabaseEditorTests
         Dim main = StartMainForm()
         Try
             Dim maskColourItemOn = False
+            Dim missingPictures = -1
             WhenShown(Of DatabaseResourcesForm)(
                 Sub(f)
                     f.NewResourceButton.PerformClick()
@@ -351,6 +352,16 @@ Public Class DatabaseEditorTests
                     f.ResourceEditTextBox.Text = "hair02"
                     CallPrivate(f, "ResourceEditTextBox_Leave", f.ResourceEditTextBox, EventArgs.Empty)
                     Pump()
+                    ' Until Apply, the pictures of the renamed resource, and of a file renamed
+                    ' in it, stay in its first folder.
+                    SelectOnly(f.FilesListView, f.FilesListView.Items.Cast(Of ListViewItem)().First(Function(i) i.Text = "f1").Index)
+                    Pump()
+                    f.EditFileKeyToolStripMenuItem.PerformClick()
+                    f.FileEditTextBox.Text = "f1x"
+                    CallPrivate(f, "FileEditTextBox_Leave", f.FileEditTextBox, EventArgs.Empty)
+                    SelectOnly(f.ResourcesListView, 0)
+                    Pump()
+                    missingPictures = f.FilesListView.Items.Cast(Of ListViewItem)().Count(Function(i) i.SubItems.Count > 6)
                     f.DuplicateResourceButton.PerformClick()
                     CallPrivate(f, "ResourceEditTextBox_Leave", f.ResourceEditTextBox, EventArgs.Empty)
                     f.ApplyButton.PerformClick()
@@ -359,6 +370,7 @@ Public Class DatabaseEditorTests
 
             Assert.Empty(Messages)
             Assert.True(maskColourItemOn, "The mask colour item is off for a file of a mask-coloured template.")
+            Assert.Equal(0, missingPictures)
             Dim resources = LoadData(Of Dictionary(Of String, RMXGEN_Resource))("resource.json")
             Assert.Equal({"NewResource1", "hair02", "hat01"}, resources.Keys.OrderBy(Function(k) k, StringComparer.Ordinal))
             Assert.Equal("NewResource1", resources("NewResource1").Files("f1m").Name)
